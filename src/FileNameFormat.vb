@@ -1,0 +1,35 @@
+Public Class FileNameFormat
+    Public delimiter As String
+    Public dateFormat As String
+    Public userText As String
+    Public fields() As MsgGlobals.FilenameFormatFieldsEnum
+
+
+    ''' <summary>
+    ''' Column 0 is the field name and column 1 the include flag. Included fields keep table row
+    ''' order, which sets their order in the name.
+    ''' </summary>
+    Public Sub SetupFileNameFormat(ByVal dsFormatFields As DataSet, ByVal dsProgramSettings As DataSet)
+        Dim itm As String
+        Dim include As Boolean
+        Dim c As Integer = 0
+
+        ' There is no Try here, so a DBNull setting makes CStr throw to the caller.
+        delimiter = CStr(dsProgramSettings.Tables(0).Rows(0).Item("FileFormatDelimiter"))
+        dateFormat = CStr(dsProgramSettings.Tables(0).Rows(0).Item("FileFormatDateFormat"))
+        userText = CStr(dsProgramSettings.Tables(0).Rows(0).Item("FileFormatUserText"))
+        If dsFormatFields.Tables(0).Rows.Count > 0 Then
+            For tCount As Integer = 0 To dsFormatFields.Tables(0).Rows.Count - 1
+                itm = CStr(dsFormatFields.Tables(0).Rows(tCount).Item(0))
+                include = CBool(dsFormatFields.Tables(0).Rows(tCount).Item(1))
+                If include Then
+                    ' The array grows by one per included field; if no row is included, fields
+                    ' stays Nothing.
+                    ReDim Preserve fields(c)
+                    fields(c) = modFunctions.GetFileFormatEnum(itm)
+                    c = c + 1
+                End If
+            Next tCount
+        End If
+    End Sub
+End Class
