@@ -414,22 +414,6 @@ Partial Public Class CdlgMain
 
     End Sub
 
-    Private Enum MFDlgAction
-        None
-        SetSavePath
-        UseDefaultOptions
-        ClearSettings
-        CloseDialog
-    End Enum
-
-    Private Enum MappedFolderState
-        NotMapped
-        Mapped
-        NotSelected
-        UseDefault
-        UseDefaultAll
-    End Enum
-
     Private Sub MFEnableControls(Optional ByVal action As MFDlgAction = MFDlgAction.None)
         'Check the current state of the selected node
         Dim NodeState As MappedFolderState

@@ -25,6 +25,21 @@ Partial Public Class CdlgMain
         UseDefaultAll
         SetSavePath
         ClearSettings
+        CloseDialog
+    End Enum
+
+    Public Enum ImageIndexEnum As Integer
+        SetSavePath = 0
+        SetSavePathBlink = 1
+        Mailbox = ImageEnum.Mailbox
+        Greyed = ImageEnum.MailNotMapped
+    End Enum
+
+    Public Enum FolderListIcon As Integer
+        NotMapped = ImageEnum.MailNotMapped
+        NotMappedCurrent = ImageEnum.MailMapped
+        DefaultOptions = ImageEnum.MailNotMapped
+        DefaultOptionsCurrent = ImageEnum.MailWarning
     End Enum
 
 #End Region

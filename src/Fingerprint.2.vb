@@ -3,7 +3,7 @@ Imports System.Net.NetworkInformation
 Imports System.Management
 #End Region
 
-Public Class Fingerprint
+Partial Public Class Fingerprint
 
     Public Shared Function HWFPValue() As String
         ' The two values are matched exactly and case-sensitively; on a match the fingerprint
@@ -112,7 +112,7 @@ Public Class Fingerprint
         Return str.Substring(0, 8)
     End Function
 
-    Public Class CPU
+    Partial Public Class CPU
 
         ''' <summary>
         ''' Fallback order is UniqueId, then ProcessorId, then Name, then Manufacturer.
@@ -211,7 +211,7 @@ Public Class Fingerprint
 
     End Class
 
-    Public Class Disk
+    Partial Public Class Disk
         Public Shared Function Id() As String
             'Primary Disk Identifier, using Index enumeration property
             '0 is primary harddrive, etc.

@@ -1,7 +1,7 @@
 Imports Microsoft.Win32
 Imports System.Management
 
-Public Class Fingerprint
+Partial Public Class Fingerprint
 
     ''' <summary>
     ''' Reads one WMI property from the first instance that has it. If an instance's property is
@@ -38,51 +38,19 @@ Public Class Fingerprint
         Return result
     End Function
 
-    ''' <summary>
-    ''' For example, 4 processors, system drive C, domain CORP, machine PC1 and OS 6.1.7601 hash the
-    ''' text "4CCORPPC1617601". Renaming the machine, changing domain or an OS build update changes
-    ''' the result.
-    ''' </summary>
-    Public Shared Function HWFPValue() As String
-        Return (System.Environment.ProcessorCount.ToString + _
-            System.Environment.SystemDirectory.Substring(0, 1) + _
-            System.Environment.UserDomainName + _
-            System.Environment.MachineName + _
-            System.Environment.OSVersion.Version.Major.ToString + _
-            System.Environment.OSVersion.Version.Minor.ToString + _
-            System.Environment.OSVersion.Version.Build.ToString).GetHashCode.ToString
-    End Function
 
 
-    Public Class CPU
+    Partial Public Class CPU
         'Processor information
         Public Shared Function Architecture() As String
             Return identifier("Win32_Processor", "AddressWidth")
         End Function
-
-        Public Shared Function Name() As String
-            Return identifier("Win32_Processor", "Name")
-        End Function
-
-        Public Shared Function Id() As String
-            Return hash("CPU >> " & identifier("Win32_Processor", "ProcessorId".ToString))
-        End Function
     End Class
 
 
-    Public Class Bios
-        'Bios information
-        Public Shared Function Manufacturer() As String
-            Return hash("BIOS >> " & identifier("Win32_BIOS", "Manufacturer".ToString))
-        End Function
-
-        Public Shared Function SerialNumber() As String
-            Return hash("BIOS >> " & identifier("Win32_BIOS", "SerialNumber".ToString))
-        End Function
-    End Class
 
 
-    Public Class Disk
+    Partial Public Class Disk
         'Disk information
         Public Shared Function VolumeSerial() As String
             ' The drive letter only prefixes the text. The serial comes from the first logical
@@ -90,23 +58,9 @@ Public Class Fingerprint
             Return hash("DISK >> " & Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments).Substring(0, 1) & ":" & identifier("Win32_LogicalDisk", "VolumeSerialNumber".ToString))
         End Function
 
-        ''' <summary>
-        ''' This is a constant, so the disk field is the same on every machine.
-        ''' </summary>
-        Public Shared Function Signature() As String
-
-            Return "DISK >> DEFAULT"
-
-        End Function
     End Class
 
 
-    Public Class MAC
-        'MAC information
-        Public Shared Function MACAddress() As String
-            Return hash("MAC >> " & identifier("Win32_NetworkAdapterConfiguration", "MacAddress".ToString))
-        End Function
-    End Class
 
     Public Class MACAlt
         'Second check if more than 1 NIC

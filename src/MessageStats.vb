@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Holds the counters for one save run; the constructor starts all nine at zero.
 ''' </summary>
-Class MessageStats
+Public Class MessageStats
     Public intFilesSaved As Integer
     Public intFilesNotSaved As Integer
     Public intNonMailItemsNotSaved As Integer

@@ -6,7 +6,7 @@ Imports System.IO
 ''' <summary>
 ''' Settings dialog with four tabs. Browse/Save picks a destination and saves messages, File Format
 ''' sets the filename rules, Configured Folders maps mail folders to save paths, and About shows
-''' registration. Settings come from XML files under AppPath, and some come from NetPath when it is
+''' registration. Settings come from XML files under ConfigPath, and some come from NetPath when it is
 ''' set.
 ''' </summary>
 Public Class dlgMain
@@ -18,6 +18,7 @@ Public Class dlgMain
     Dim dsConfiguredFolders As New DataSet
 
     Dim strEncryptedKey, strTrialExpires As String
+    Dim objCrypto As New Crypto
     Dim blnNoXMLFile As Boolean
 
     Private Sub ExpTree_ExpTreeNodeSelected(ByVal SelPath As String, ByVal Item As ExpTreeLib.CShItem) Handles ExpTree.ExpTreeNodeSelected
@@ -39,14 +40,14 @@ Public Class dlgMain
         'Get Application Data Path
         Try
             InstallPath = My.Application.Info.DirectoryPath
-            AppPath = My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData
+            ConfigPath = My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData
             ' Index is the 1-based position of "Microsoft" in the all-users data path, and Left
             ' keeps the text before it. For example "X:\Data\Microsoft\..." gives "X:\Data\", and
             ' the product folder is then appended. With no "Microsoft", Index is 0, Left gets -1
             ' and throws, and the Catch exits the application.
-            Dim Index As Integer = InStr(AppPath, "Microsoft", CompareMethod.Binary)
-            AppPath = Microsoft.VisualBasic.Left(AppPath, Index - 1)
-            AppPath = AppPath & "Milavo Ltd\WelsaLio"
+            Dim Index As Integer = InStr(ConfigPath, "Microsoft", CompareMethod.Binary)
+            ConfigPath = Microsoft.VisualBasic.Left(ConfigPath, Index - 1)
+            ConfigPath = ConfigPath & "Milavo Ltd\WelsaLio"
 
             ' Reset before the loaders, which only ever set it to True.
             blnNoXMLFile = False ' Defensive programming...
@@ -93,7 +94,7 @@ Public Class dlgMain
                 GetFavourites()
                 lstFavourites.ClearSelected()
 
-                If AdminLocked = True Then
+                If FileFormatLocked = True Then
                     AdminLockSettings(True)
                 End If
 
@@ -121,7 +122,7 @@ Public Class dlgMain
         ' Get registration settings from file
         Try
             dsRegSettings.Clear()
-            dsRegSettings.ReadXml(AppPath & "\WelsaLioReg.xml")
+            dsRegSettings.ReadXml(ConfigPath & "\WelsaLioReg.xml")
 
             If dsRegSettings.Tables(0).Rows.Count > 0 Then
                 strEncryptedKey = CStr(dsRegSettings.Tables(0).Rows(0).Item(0))
@@ -130,18 +131,18 @@ Public Class dlgMain
                 If dsRegSettings.Tables(0).Rows(0).Item(1) > "" Then
                     ' Column 0 holds the encrypted key and column 1 the encrypted expiry. An empty
                     ' expiry is filled in below, so a file read on day D is saved with D+14.
-                    strTrialExpires = CDate(Decrypt(dsRegSettings.Tables(0).Rows(0).Item(1)))
+                    strTrialExpires = CDate(objCrypto.Decrypt(dsRegSettings.Tables(0).Rows(0).Item(1)))
                 Else
                     ' No trial expires field, let's add one now + 14 days.
                     strTrialExpires = DateAdd(DateInterval.Day, 14, DateTime.Now)
-                    dsRegSettings.Tables(0).Rows(0).Item(1) = Encrypt(strTrialExpires) ' Although not used, it should be encrypted
-                    dsRegSettings.WriteXml(AppPath & "\WelsaLioReg.xml")
+                    dsRegSettings.Tables(0).Rows(0).Item(1) = objCrypto.Encrypt(strTrialExpires) ' Although not used, it should be encrypted
+                    dsRegSettings.WriteXml(ConfigPath & "\WelsaLioReg.xml")
                 End If
 
                 ' An empty key means trial. No tier branch runs, so the controls keep their
                 ' designer state and Remove Key stays disabled.
                 If strEncryptedKey > "" Then
-                    Dim strKey As String = Decrypt(strEncryptedKey)
+                    Dim strKey As String = objCrypto.Decrypt(strEncryptedKey)
                     ' Issue any default settings based on the registration so far.
                     If InStr(strKey, "Lite") > 0 Then
                         optSaveEntireFolder.Enabled = False 'Disable save entire folder feature
@@ -224,7 +225,7 @@ Public Class dlgMain
         ' Get program settings from file
         Try
             dsProgramSettings.Clear()
-            dsProgramSettings.ReadXml(AppPath & "\WelsaLioSettings.xml")
+            dsProgramSettings.ReadXml(ConfigPath & "\WelsaLioSettings.xml")
 
             If dsProgramSettings.Tables(0).Rows.Count > 0 Then
                 'Check is Network Version otherwise use local settings
@@ -233,7 +234,7 @@ Public Class dlgMain
                 ' replaced by the network copy, and every value read below comes from it.
                 If NetPath.Length > 0 Then
                     lblSettingsMode.Text = "Settings Mode: NETWORK"
-                    Me.Text = "WelsaLio " & WelsaLioVersion & " (Network Mode)"
+                    Me.Text = "WelsaLio " & pubRegData.mVersion.value & " (Network Mode)"
                     If File.Exists(NetPath & "\WelsaLioSettings.xml") Then
                         dsProgramSettings.Clear()
                         dsProgramSettings.ReadXml(NetPath & "\WelsaLioSettings.xml")
@@ -243,7 +244,7 @@ Public Class dlgMain
                         blnNoXMLFile = True
                     End If
                 Else
-                    Me.Text = "WelsaLio " & WelsaLioVersion & " (Local Mode)"
+                    Me.Text = "WelsaLio " & pubRegData.mVersion.value & " (Local Mode)"
                 End If
                 ' Settings columns are positional. 0 is the delete flag, 1 the delimiter, 2 the
                 ' date format, 3 the user text and 4 the root folder. 5 is the network path, 6–7
@@ -251,23 +252,23 @@ Public Class dlgMain
                 ' the auto backup and FTP values. Columns 6, 7 and 13–21 are stored encrypted, and
                 ' SaveFormat writes columns 0–4 back by the same index.
                 If CBool(dsProgramSettings.Tables(0).Rows(0).Item(0)) = True Then
-                    DeleteFromInbox = True
+                    pubSaveOptions.blnDeleteMessage = True
                 Else
-                    DeleteFromInbox = False
+                    pubSaveOptions.blnDeleteMessage = False
                 End If
 
-                FileFormatDelimiter = CStr(dsProgramSettings.Tables(0).Rows(0).Item(1))
-                FileFormatDateFormat = CStr(dsProgramSettings.Tables(0).Rows(0).Item(2))
-                FileFormatUserText = CStr(dsProgramSettings.Tables(0).Rows(0).Item(3))
+                pubFileNameFormat.delimiter = CStr(dsProgramSettings.Tables(0).Rows(0).Item(1))
+                pubFileNameFormat.dateFormat = CStr(dsProgramSettings.Tables(0).Rows(0).Item(2))
+                pubFileNameFormat.userText = CStr(dsProgramSettings.Tables(0).Rows(0).Item(3))
                 RootFolder = CStr(dsProgramSettings.Tables(0).Rows(0).Item(4))
                 AdminUserName = CStr(dsProgramSettings.Tables(0).Rows(0).Item(6))
-                AdminUserName = Decrypt(AdminUserName)
+                AdminUserName = objCrypto.Decrypt(AdminUserName)
                 AdminPassword = CStr(dsProgramSettings.Tables(0).Rows(0).Item(7))
-                AdminPassword = Decrypt(AdminPassword)
+                AdminPassword = objCrypto.Decrypt(AdminPassword)
                 If CBool(dsProgramSettings.Tables(0).Rows(0).Item(8)) = True Then
-                    AdminLocked = True
+                    FileFormatLocked = True
                 Else
-                    AdminLocked = False
+                    FileFormatLocked = False
                 End If
                 If CBool(dsProgramSettings.Tables(0).Rows(0).Item(9)) = True Then
                     SaveSettingsLocked = True
@@ -285,25 +286,25 @@ Public Class dlgMain
                     AutoBackupEnabled = False
                 End If
 
-                AutoInboxBackupPath = Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(13)))
-                AutoSentBackupPath = Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(14)))
+                AutoInboxBackupPath = objCrypto.Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(13)))
+                AutoSentBackupPath = objCrypto.Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(14)))
 
                 If CBool(dsProgramSettings.Tables(0).Rows(0).Item(15)) = True Then
                     FTPAutoBackupEnabled = True
                 Else
                     FTPAutoBackupEnabled = False
                 End If
-                FTPAutoBackupHost = Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(16)))
-                FTPAutoBackupUsername = Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(17)))
-                FTPAutoBackupPassword = Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(18)))
-                FTPAutoBackupPort = Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(19)))
-                FTPAutoInboxBackupPath = Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(20)))
-                FTPAutoSentBackupPath = Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(21)))
+                FTPAutoBackupHost = objCrypto.Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(16)))
+                FTPAutoBackupUsername = objCrypto.Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(17)))
+                FTPAutoBackupPassword = objCrypto.Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(18)))
+                FTPAutoBackupPort = objCrypto.Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(19)))
+                FTPAutoInboxBackupPath = objCrypto.Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(20)))
+                FTPAutoSentBackupPath = objCrypto.Decrypt(CStr(dsProgramSettings.Tables(0).Rows(0).Item(21)))
 
-                chkDeleteFromInbox.Checked = DeleteFromInbox
-                cboDelimiter.Text = FileFormatDelimiter
-                cboDateFormat.Text = FileFormatDateFormat
-                txtDefaultUserText.Text = FileFormatUserText
+                chkDeleteFromInbox.Checked = pubSaveOptions.blnDeleteMessage
+                cboDelimiter.Text = pubFileNameFormat.delimiter
+                cboDateFormat.Text = pubFileNameFormat.dateFormat
+                txtDefaultUserText.Text = pubFileNameFormat.userText
                 txtRootFolder.Text = RootFolder
             Else
                 MsgBox("Error: Unable to locate settings/file.")
@@ -373,7 +374,7 @@ Public Class dlgMain
             If NetPath.Length > 0 Then
                 dsFormatFields.ReadXml(NetPath & "\WelsaLioFields.xml")
             Else
-                dsFormatFields.ReadXml(AppPath & "\WelsaLioFields.xml")
+                dsFormatFields.ReadXml(ConfigPath & "\WelsaLioFields.xml")
             End If
 
 
@@ -416,7 +417,7 @@ Public Class dlgMain
                 ' With saving locked, favourites come from NetPath.
                 dsFavourites.ReadXml(NetPath & "\WelsaLioFavourites.xml")
             Else
-                dsFavourites.ReadXml(AppPath & "\WelsaLioFavourites.xml")
+                dsFavourites.ReadXml(ConfigPath & "\WelsaLioFavourites.xml")
             End If
 
             If dsFavourites.Tables(0).Rows.Count > 0 Then
@@ -443,7 +444,7 @@ Public Class dlgMain
             If SaveSettingsLocked = True Then
                 dsConfiguredFolders.ReadXml(NetPath & "\WelsaLioConfiguredFolders.xml")
             Else
-                dsConfiguredFolders.ReadXml(AppPath & "\WelsaLioConfiguredFolders.xml")
+                dsConfiguredFolders.ReadXml(ConfigPath & "\WelsaLioConfiguredFolders.xml")
             End If
 
         Catch ex As Exception
@@ -564,7 +565,7 @@ Public Class dlgMain
 
     Sub SaveFavourites()
         'Public sub, save favourites data set and re-load
-        dsFavourites.WriteXml(AppPath & "\WelsaLioFavourites.xml")
+        dsFavourites.WriteXml(ConfigPath & "\WelsaLioFavourites.xml")
         GetFavourites()
 
     End Sub
@@ -595,15 +596,15 @@ Public Class dlgMain
         dsProgramSettings.Tables(0).Rows(0).Item(0) = chkDeleteFromInbox.Checked.ToString()
 
         Dim blnDeleteInbox As Boolean = chkDeleteFromInbox.Checked
-        DeleteFromInbox = blnDeleteInbox
+        pubSaveOptions.blnDeleteMessage = blnDeleteInbox
         dsProgramSettings.Tables(0).Rows(0).Item(1) = cboDelimiter.Text
         dsProgramSettings.Tables(0).Rows(0).Item(2) = cboDateFormat.Text
         dsProgramSettings.Tables(0).Rows(0).Item(3) = txtDefaultUserText.Text
         dsProgramSettings.Tables(0).Rows(0).Item(4) = txtRootFolder.Text
 
         'Save data sets
-        dsProgramSettings.WriteXml(AppPath & "\WelsaLioSettings.xml")
-        dsFormatFields.WriteXml(AppPath & "\WelsaLioFields.xml")
+        dsProgramSettings.WriteXml(ConfigPath & "\WelsaLioSettings.xml")
+        dsFormatFields.WriteXml(ConfigPath & "\WelsaLioFields.xml")
 
         ' Get new settings
         GetProgramSettings()
@@ -633,7 +634,7 @@ Public Class dlgMain
         End If
 
         'Save updated favourites information & reload
-        dsFavourites.WriteXml(AppPath & "\WelsaLioFavourites.xml")
+        dsFavourites.WriteXml(ConfigPath & "\WelsaLioFavourites.xml")
         GetFavourites()
 
     End Sub
@@ -693,10 +694,10 @@ Public Class dlgMain
 
                     If optSaveSelected.Checked = True Then
                         ' Save messages
-                        Connect.SaveMessages(strPath, strRtnString, strDelimChar, cboDateFormat.Text, txtDefaultUserText.Text, blnChecked)
+                        Connect.SaveSelectedMessages(strPath, pubFileNameFormat, pubSaveOptions)
                     ElseIf optSaveEntireFolder.Checked = True Then
                         ' Save whole folder
-                        Connect.CreateFolders(strPath, strRtnString, strDelimChar, cboDateFormat.Text, txtDefaultUserText.Text, blnChecked)
+                        Connect.SaveEntireFolder(strPath, pubFileNameFormat, pubSaveOptions, True)
                     End If
                 Else
                     MsgBox("Sorry the path name is too long. Must be " & PathLength.ToString & " characters or less.", MsgBoxStyle.Exclamation, "WelsaLio")
@@ -709,7 +710,7 @@ Public Class dlgMain
             ' Configured-folder saving skips the path checks. Its paths come from
             ' dsConfiguredFolders as loaded by PopulateConfiguredFolders and edited on the
             ' Configured Folders tab.
-            Connect.ConfiguredFolders(dsConfiguredFolders, strRtnString, strDelimChar, cboDateFormat.Text, txtDefaultUserText.Text, blnChecked)
+            Connect.SaveConfiguredFolders(dsConfiguredFolders, dsProgramSettings, pubSaveOptions, False)
         End If
 
     End Sub
@@ -756,7 +757,7 @@ Public Class dlgMain
             If Len(strPath) <= PathLength Then
 
                 'Save whole folder
-                Connect.CreateFolders(strPath, strRtnString, strDelimChar, cboDateFormat.Text, txtDefaultUserText.Text, blnChecked)
+                Connect.SaveEntireFolder(strPath, pubFileNameFormat, pubSaveOptions, True)
             Else
                 MsgBox("Sorry the path name is too long. Must be " & PathLength.ToString & " characters or less.", MsgBoxStyle.Exclamation, "WelsaLio")
             End If
@@ -786,11 +787,11 @@ Public Class dlgMain
             If answer = vbYes Then
                 ' A fresh copy is read and only column 0, the key, is blanked, so the expiry in
                 ' column 1 is kept.
-                dsRegInfo.ReadXml(AppPath & "\WelsaLioReg.xml")
+                dsRegInfo.ReadXml(ConfigPath & "\WelsaLioReg.xml")
                 'Zap registration key
                 dsRegInfo.Tables(0).Rows(0).Item(0) = ""
                 'Write registration settings
-                dsRegInfo.WriteXml(AppPath & "\WelsaLioReg.xml")
+                dsRegInfo.WriteXml(ConfigPath & "\WelsaLioReg.xml")
                 dsRegInfo = Nothing
                 'Reset registered name on about page
                 lblRegInfo.Text = "Registered Name:"
@@ -802,7 +803,7 @@ Public Class dlgMain
 
                 ' strEncryptedKey still holds the key read at load, because only the file copy was
                 ' blanked. The code is that key followed by the encrypted marker.
-                ofile.WriteLine(strEncryptedKey & Encrypt("UNREGISTER"))
+                ofile.WriteLine(strEncryptedKey & objCrypto.Encrypt("UNREGISTER"))
                 ofile.Close()
 
                 MsgBox("The file C:\WelsaLioUnRegCode.txt has been created containing an unregistration code." & vbCrLf & "Should you wish to transfer your license please email it to support@milavo.example")
@@ -1054,7 +1055,7 @@ Public Class dlgMain
                 dsConfiguredFolders.Tables(0).Rows.Add(drConfiguredFolderRow)
                 ' The file is written at once. The node's tag and icon are updated directly
                 ' instead of rebuilding the tree.
-                dsConfiguredFolders.WriteXml(AppPath & "\WelsaLioConfiguredFolders.xml")
+                dsConfiguredFolders.WriteXml(ConfigPath & "\WelsaLioConfiguredFolders.xml")
 
                 lblConfiguredFolderSetup.Text = "Mail Folder:" & Chr(13) & Chr(10) & lblSelectedFolderName.Text & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Path:" & Chr(13) & Chr(10) & strPath
                 trvConfiguredFolders.SelectedNode.Tag = lblSelectedFolderID.Text & "," & strPath
@@ -1085,7 +1086,7 @@ Public Class dlgMain
             End If
 
             'Save updated configured folders information & reload
-            dsConfiguredFolders.WriteXml(AppPath & "\WelsaLioConfiguredfolders.xml")
+            dsConfiguredFolders.WriteXml(ConfigPath & "\WelsaLioConfiguredfolders.xml")
             lblConfiguredFolderSetup.Text = "Mail Folder:" & Chr(13) & Chr(10) & lblSelectedFolderName.Text & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Path:" & Chr(13) & Chr(10) & "Not Configured"
             ' The trailing comma is kept so trvConfiguredFolders_NodeMouseClick still finds
             ' SplitStr(1).

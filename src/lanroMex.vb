@@ -29,7 +29,7 @@ Module lanroMex
         CheckRegistered = -1   'not in a trial state
 
         If EncryptedKey > "" Then 'not in trial
-            tempStr = Decrypt(EncryptedKey) 'now you have the name of the computer in tempStr
+            tempStr = New Crypto().Decrypt(EncryptedKey) 'now you have the name of the computer in tempStr
 
             'Strip out everything we don not want
             If InStr(tempStr, "Lite") > 0 Then tempStr = Left(tempStr, Len(tempStr) - 4)

@@ -34,7 +34,7 @@ Namespace WelsaLioWS
         ''' </summary>
         Public Sub New()
             MyBase.New
-            Me.Url = Global.WelsaLio.My.MySettings.Default.WelsaLio_WelsaLioWS_WelsaLioWebService
+            Me.Url = Global.WelsaLio.MySettings.Default.WelsaLio_WelsaLioWS_WelsaLioWebService
             If (Me.IsLocalFileSystemWebService(Me.Url) = true) Then
                 Me.UseDefaultCredentials = true
                 Me.useDefaultCredentialsSetExplicitly = false

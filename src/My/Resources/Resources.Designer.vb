@@ -67,6 +67,16 @@ Namespace My.Resources
         '''<summary>
         '''  Looks up a localized resource of type System.Drawing.Bitmap.
         '''</summary>
+        Friend ReadOnly Property Milavo_80x78() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("Milavo_80x78", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type System.Drawing.Bitmap.
+        '''</summary>
         Friend ReadOnly Property Sarcophagus_80x78() As System.Drawing.Bitmap
             Get
                 Dim obj As Object = ResourceManager.GetObject("Sarcophagus_80x78", resourceCulture)
