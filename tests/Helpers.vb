@@ -73,15 +73,15 @@ Friend Module Helpers
 End Module
 
 ''' <summary>
-''' While it lives, a Windows Forms timer on the test's thread hands each modal window that opens
-''' to the answer, once, and records the window's title.
+''' While it lives, a Windows Forms timer on the test's thread hands each open modal window to
+''' the answer at every tick, and records each window's type once.
 ''' </summary>
 Friend Class ModalAnswer
     Implements IDisposable
     Private WithEvents timer As New Timer With {.Interval = 100}
     Private ReadOnly answer As Action(Of Form)
-    Private ReadOnly answered As New HashSet(Of Form)
-    Friend ReadOnly Titles As New List(Of String)
+    Private ReadOnly seen As New HashSet(Of Form)
+    Friend ReadOnly Shown As New List(Of String)
 
     Friend Sub New(ByVal answer As Action(Of Form))
         Me.answer = answer
@@ -90,8 +90,8 @@ Friend Class ModalAnswer
 
     Private Sub timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles timer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If f.Modal AndAlso f.Visible AndAlso answered.Add(f) Then
-                Titles.Add(f.Text)
+            If f.Modal AndAlso f.Visible Then
+                If seen.Add(f) Then Shown.Add(f.GetType().Name)
                 answer(f)
             End If
         Next
@@ -102,3 +102,16 @@ Friend Class ModalAnswer
         timer.Dispose()
     End Sub
 End Class
+
+Friend Module Licence
+    ''' <summary>
+    ''' Sets the registration record as the licence server would have left it for a licence of
+    ''' this type, checked today and expiring in two months; the add-in's checks still run.
+    ''' </summary>
+    Friend Sub SetLicence(ByVal type As CRegistration.LicenseTypeEnum)
+        pubRegData.mLicenceType.value = type
+        pubRegData.mExpiryDate.value = Date.UtcNow.AddDays(60)
+        pubRegData.mLastConnectDate.value = Date.UtcNow
+        pubRegData.mRetryDays.value = "7"
+    End Sub
+End Module
