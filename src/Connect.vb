@@ -283,6 +283,7 @@ Public Class Connect
 
 
                     strPath = CreateFilename(objMessage, pubFileNameFormat, "")
+                    filenameOnly = strPath & ".msg"
 
                     If AutoBackupEnabled Then
                         ' Adds the separator only when BackupPath lacks one, so "C:\Backup"
@@ -313,12 +314,10 @@ Public Class Connect
                         SafeTracer("FTPAutoBackupPath: " & FTPAutoBackupPath)
                         '---- Saves the file paths
 
-                        filenameOnly = strPath & ".msg"
-
                         If Microsoft.VisualBasic.Right(ConfigPath, 1) = "\" Then
-                            strPath = ConfigPath & strPath & ".msg"
+                            strPath = ConfigPath & filenameOnly
                         Else
-                            strPath = ConfigPath & "\" & strPath & ".msg"
+                            strPath = ConfigPath & "\" & filenameOnly
                         End If
 
                         If pubRegData.mLicenceType.value = CRegistration.LicenseTypeEnum.Trial Then
@@ -336,7 +335,7 @@ Public Class Connect
                         objMessage.SaveAs(strPath)
 
                         '---- Build the remote address from the remote path
-                        Dim uri As String = "ftp://" & FTPAutoBackupHost & "/" & FTPAutoBackupPath & "/" & filenameOnly
+                        Dim uri As String = "ftp://" & FTPAutoBackupHost & ":" & FTPAutoBackupPort & "/" & FTPAutoBackupPath & "/" & filenameOnly
 
                         '---- Connect to the FTP server
                         Dim req As Net.FtpWebRequest = CType(Net.WebRequest.Create(uri), Net.FtpWebRequest)
