@@ -34,6 +34,8 @@ Friend Module Helpers
     ''' OnStartupComplete. SetAppPath's complaint about the test runner's data folder is closed.
     ''' </summary>
     Friend Function StartAddIn(ByVal mailboxDir As String, ByRef app As Outlook.Application) As Connect
+        ' Shared fields outlive a test, as they never outlive a host's run: a new run starts without a dialog.
+        Connect.dlgMain = Nothing
         app = MailboxLoader.Load(mailboxDir)
         Dim addin As Connect = CType(MailboxLoader.LoadAddIn(), Connect)
         Dim custom As Array = New Object() {}
