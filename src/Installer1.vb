@@ -49,7 +49,7 @@ Imports System.Security.Permissions
             Dim batchFile As String
             ' The script must sit beside this assembly. A missing file makes Process.Start throw;
             ' the error is only logged and installation still completes.
-            batchFile = My.Application.Info.DirectoryPath & "\WelsaLioSettings.bat"
+            batchFile = System.IO.Path.GetDirectoryName(Me.GetType().Assembly.Location) & "\WelsaLioSettings.bat"
             EventLog.WriteEntry("WelsaLio", batchFile)
             ' The started process is not waited on, so the commit finishes before the script does.
             Dim pProcess As Process = Process.Start(batchFile)
