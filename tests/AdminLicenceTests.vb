@@ -85,10 +85,13 @@ Public Class AdminLicenceTests
         Dim app As Outlook.Application = Nothing
         StartAddIn(NewMailbox(), app)
         SetLicence(CRegistration.LicenseTypeEnum.Pro)
-        Dim afterUpdate As CRegistration.LicenseTypeEnum, reminder As String = Nothing
+        Dim afterUpdate As CRegistration.LicenseTypeEnum, reminder As String = Nothing, updated As Boolean = False
         Dim act As Action(Of Form) =
             Sub(f)
                 If TypeOf f Is CdlgMain Then
+                    ' The second opening shows the dialog while its load waits on the reminder.
+                    If updated Then Return
+                    updated = True
                     Dim dlg As CdlgMain = CType(f, CdlgMain)
                     dlg.tabWelsaLio.SelectedTab = dlg.tabAbout
                     dlg.cmdUpdateLicense.PerformClick()
