@@ -138,7 +138,7 @@ Partial Public Class CdlgMain
                 ' This commits all pending row changes in the set, then writes the whole set, not
                 ' only this folder.
                 dsConfiguredFolders.AcceptChanges()
-                dsConfiguredFolders.WriteXml(ConfigPath + "\WelsaLioConfiguredfolders.xml")
+                dsConfiguredFolders.WriteXml(ConfigPath + "\WelsaLioConfiguredFolders.xml")
             End If
         Catch exp As System.Exception
             ' On error the changes made so far stay in memory unwritten.
@@ -408,7 +408,7 @@ Partial Public Class CdlgMain
         rowsStatus("FolderID") = folderRow.Item("FolderID")
         dsConfiguredFolders.Tables("Status").Rows.Add(rowsStatus)
 
-        dsConfiguredFolders.WriteXml(ConfigPath + "\WelsaLioConfiguredfolders.xml")
+        dsConfiguredFolders.WriteXml(ConfigPath + "\WelsaLioConfiguredFolders.xml")
         ' The list is added to after saving, so list order matches the child row order.
         lstMFFileOptions.Items.Add(strField, blnChecked)
 
