@@ -689,7 +689,7 @@ Partial Public Class CdlgMain
         ' AcceptChanges removes the rows marked as deleted, so WriteXml leaves them out. The file
         ' is rewritten even when no row matched.
         dsConfiguredFolders.AcceptChanges()
-        dsConfiguredFolders.WriteXml(ConfigPath & "\" & "WelsaLioConfiguredFolders.xml")
+        dsConfiguredFolders.WriteXml(ConfigPath & "\" & "WelsaLioConfiguredFolders.xml", XmlWriteMode.WriteSchema)
 
     End Sub
 
