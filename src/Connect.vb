@@ -940,6 +940,7 @@ Public Class Connect
                                 pubFileNameFormat = MsgGlobals.pubFileNameFormat
                             Else
                                 UseDefaults = False
+                                pubFileNameFormat = New FileNameFormat
                                 folderFFDelimiter = currentConfiguredFolder("FileFormatDelimiter").ToString
                                 pubFileNameFormat.delimiter = SetDelimeter(folderFFDelimiter)
                                 pubFileNameFormat.dateFormat = currentConfiguredFolder("FileFormatDateFormat").ToString
