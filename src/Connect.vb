@@ -550,7 +550,7 @@ Public Class Connect
                     Return SaveMessageEnum.Cancel
                 End If
 
-                If TypeOf objMyFolder.Items.Item(i) Is MailItem Or TypeOf objMyFolder.Items.Item(i) Is ReportItem Then
+                If TypeOf objMyFolder.Items.Item(i) Is MailItem Then
                     msg = DirectCast(objMyFolder.Items.Item(i), Microsoft.Office.Interop.Outlook.MailItem)
 
                     Select Case saveOptions.saveAttachments
@@ -683,7 +683,7 @@ Public Class Connect
                 For i = 1 To listSize
                     ' Explorer selections are 1-based COM collections.
                     SafeTracer(TypeName(objApplication.ActiveExplorer.Selection(i)))
-                    If TypeOf objApplication.ActiveExplorer.Selection(i) Is MailItem Or TypeOf objApplication.ActiveExplorer.Selection(i) Is ReportItem Then
+                    If TypeOf objApplication.ActiveExplorer.Selection(i) Is MailItem Then
 
                         msgList(listIndex) = DirectCast(objApplication.ActiveExplorer.Selection(i), Microsoft.Office.Interop.Outlook.MailItem)
 
