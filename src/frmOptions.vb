@@ -47,11 +47,11 @@ Public Class frmOptions
             cbSaveAsType.SelectedIndex = mSaveOptions.saveAsType
             chkDeleteMail.Checked = mSaveOptions.blnDeleteMessage
 
-            radTruncateAlways.Checked = MsgGlobals.pubSaveOptions.blnTruncateAlways
-            radTruncateNever.Checked = MsgGlobals.pubSaveOptions.blnTruncateNever
-            radOverwriteAlways.Checked = MsgGlobals.pubSaveOptions.blnOverwriteAlways
-            radOverwriteNever.Checked = MsgGlobals.pubSaveOptions.blnOverwriteNever
-            radSaveAllCopy.Checked = MsgGlobals.pubSaveOptions.blnSaveAllCopy
+            radTruncateAlways.Checked = mSaveOptions.blnTruncateAlways
+            radTruncateNever.Checked = mSaveOptions.blnTruncateNever
+            radOverwriteAlways.Checked = mSaveOptions.blnOverwriteAlways
+            radOverwriteNever.Checked = mSaveOptions.blnOverwriteNever
+            radSaveAllCopy.Checked = mSaveOptions.blnSaveAllCopy
 
             ' A choice of Ask is stored as both Always and Never being False, with SaveAllCopy
             ' also False for overwrite.
