@@ -409,10 +409,10 @@ Partial Public Class CdlgMain
                 If strNewFavourite > "" Then
                     'First check if there are any favourites with that name
                     intRow = lstFavourites.FindStringExact(strNewFavourite)
-                    ' List positions run one ahead of the data rows, so finding the new name at
-                    ' intFavRow + 1 means it is the favourite being edited. Keeping or re-casing
-                    ' its own name is therefore allowed.
-                    If intRow = -1 Or intRow = intFavRow + 1 Then
+                    ' Finding the new name at the selected list position means it is the
+                    ' favourite being edited. Keeping or re-casing its own name is therefore
+                    ' allowed.
+                    If intRow = -1 Or intRow = lstFavourites.SelectedIndex Then
                         blnFound = False
                     Else
                         blnFound = True
@@ -519,8 +519,10 @@ Partial Public Class CdlgMain
             ' first.
             If txtFullPath.Text > "" Then
                 Folder = InputBox("Enter new folder name. Must not contain /\*?<>|:" & Chr(34), "New Folder")
-                ' A cancelled or empty InputBox returns "", so nothing is created.
-                If Len(Folder) > 0 Then
+                ' A cancelled or empty InputBox returns "", so nothing is created. A refused
+                ' name is asked for again.
+                Do While Len(Folder) > 0
+                    blnFound = False
                     If InStr(Folder, Chr(34)) > 0 Then blnFound = True
                     If InStr(Folder, "/") > 0 Then blnFound = True
                     If InStr(Folder, "\") > 0 Then blnFound = True
@@ -540,8 +542,9 @@ Partial Public Class CdlgMain
                         ' The refresh comes first so the new folder exists in the tree before it
                         ' is expanded.
                         Me.ExpTree.ExpandANode(System.IO.Path.Combine(txtFullPath.Text, Folder))
+                        Exit Do
                     End If
-                End If
+                Loop
             Else
                 MsgBox("Use the explorer above to highlight parent folder.")
             End If
