@@ -5,17 +5,6 @@ Imports System.Reflection
 
 ''' <summary>J12 to J14 through the windows the add-in shows; the licence server refuses here.</summary>
 Public Class AdminLicenceTests
-    Implements IDisposable
-
-    ''' <summary>Each test opens the main dialog as a fresh session does, and leaves none behind.</summary>
-    Public Sub New()
-        Connect.dlgMain = Nothing
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Connect.dlgMain = Nothing
-    End Sub
-
     <Fact>
     Public Sub AdminCreatesLoginCopiesSettingsToNetworkAndRetrievesThem()
         Dim data As String = NewDataFolder()

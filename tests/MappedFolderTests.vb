@@ -2,17 +2,6 @@ Imports System.IO
 Imports System.Reflection
 
 Public Class MappedFolderTests
-    Implements IDisposable
-
-    ''' <summary>Each test starts, and leaves, the add-in as a new start of the host would: no main dialog yet.</summary>
-    Public Sub New()
-        Connect.dlgMain = Nothing
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Connect.dlgMain = Nothing
-    End Sub
-
     ''' <summary>
     ''' Opens the main dialog from the toolbar button, shows its Mapped Folders tab and runs act
     ''' from the dialog's own message loop, so that the modal windows act opens get answered:

@@ -3,7 +3,6 @@ Imports System.Reflection
 
 ''' <summary>J3 to J7: saving from the main dialog, driven through its controls.</summary>
 Public Class SaveTests
-    Inherits LeavesNoDialog
 
     <Fact>
     Public Sub SaveSelectedWritesOneFilePerMailAndCountsTheReport()
@@ -123,7 +122,6 @@ End Class
 
 ''' <summary>The rules the saves rest on: names, truncating, overwriting, attachments, deleting, stopping, the trial limit.</summary>
 Public Class SaveRuleTests
-    Inherits LeavesNoDialog
 
     <Fact>
     Public Sub CreateFilenameJoinsTheTickedFieldsWithTheDelimiter()
@@ -261,15 +259,6 @@ Public Class SaveRuleTests
     End Sub
 End Class
 
-''' <summary>The main dialog is kept by the add-in between clicks; each test here starts and ends without one.</summary>
-Public MustInherit Class LeavesNoDialog
-    Implements IDisposable
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Connect.dlgMain = Nothing
-    End Sub
-End Class
-
 Friend Module SaveHelp
     ''' <summary>The files the three mails of the sample Inbox are saved as by default.</summary>
     Friend ReadOnly InboxFiles As String() = {"2024-03-04 091500_Ann Smith_Welcome aboard.msg", "2024-03-05 143000_Bob Jones_Project plan.msg", "2024-03-06 110500_Carol White_Team lunch on Friday.msg"}
@@ -284,7 +273,6 @@ Friend Module SaveHelp
     ''' the main dialog is made anew), with a licence of this type.
     ''' </summary>
     Friend Function Started(ByVal licence As CRegistration.LicenseTypeEnum) As Outlook.Application
-        Connect.dlgMain = Nothing
         Dim app As Outlook.Application = Nothing
         StartAddIn(NewMailbox(), app)
         SetLicence(licence)
