@@ -25,7 +25,6 @@ Partial Public Class CdlgMain
         UseDefaultAll
         SetSavePath
         ClearSettings
-        CloseDialog
     End Enum
 
     Public Enum ImageIndexEnum As Integer
