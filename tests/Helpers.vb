@@ -36,6 +36,9 @@ Friend Module Helpers
     Friend Function StartAddIn(ByVal mailboxDir As String, ByRef app As Outlook.Application) As Connect
         ' Shared fields outlive a test, as they never outlive a host's run: a new run starts without a dialog.
         Connect.dlgMain = Nothing
+        ' Earlier tests' windows are finalized now, not while this one draws: libgdiplus frees fonts unsafely across threads.
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
         app = MailboxLoader.Load(mailboxDir)
         Dim addin As Connect = CType(MailboxLoader.LoadAddIn(), Connect)
         Dim custom As Array = New Object() {}
