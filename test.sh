@@ -10,7 +10,7 @@ log=$(mktemp)
 # Mono's libgdiplus now and then aborts the runtime on a double free of a font; a run that ends
 # without the runner's summary (no results at all) is run once more. Each run is bounded in time.
 for attempt in 1 2; do
-  MONO_IOMAP=all xvfb-run -a timeout -k 10 1200 mono "$runner" "$here/tests/bin/Debug/net48/WelsaLio.Tests.dll" -parallel none -noshadow "$@" 2>&1 | tee "$log"
+  MONO_IOMAP=all xvfb-run -a timeout -k 10 600 mono "$runner" "$here/tests/bin/Debug/net48/WelsaLio.Tests.dll" -parallel none -noshadow "$@" 2>&1 | tee "$log"
   summary=$(grep -Eo 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+, Skipped: [0-9]+' "$log" | tail -n 1)
   [ -n "$summary" ] && break
 done
