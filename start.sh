@@ -14,7 +14,7 @@ done
 # The licence socket goes to this machine, where no licence server answers.
 printf '127.0.0.1\n50029\n' > "$data/IPconfig.dat"
 export MONO_IOMAP=all
-mailbox="${1:-$here/stubs/sample-mailbox}"
+mailbox="${1:-$out/sample-mailbox}"  # the build's copy: Send/Receive empties its drop folders
 if [ -n "${DISPLAY:-}" ]; then
   exec mono "$out/OutlookHost.exe" "$mailbox"
 else
