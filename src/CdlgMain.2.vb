@@ -23,8 +23,6 @@ Partial Public Class CdlgMain
         InitializeComponent()
         SetupTimers()
 
-        GetFavourites()
-
     End Sub
 #End Region
 
@@ -100,6 +98,7 @@ Partial Public Class CdlgMain
                     If SaveSettingsLocked = True Then
                         Call LockSaveSettings(True)
                     End If
+                    GetFavourites()
 
                     Select Case importStatus
                         Case ImportStatusEnum.Pending

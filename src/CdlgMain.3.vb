@@ -82,7 +82,7 @@ Partial Public Class CdlgMain
 
                 SetupFTPData(Connect.appSettings.dsProgramSettings)
 
-                importStatus = GetImportStatus(CInt(Connect.appSettings.dsProgramSettings.Tables(0).Rows(0).Item("ImportStatus")))
+                If importStatus <> ImportStatusEnum.Pending Then importStatus = GetImportStatus(CInt(Connect.appSettings.dsProgramSettings.Tables(0).Rows(0).Item("ImportStatus")))
 
                 ' check settings and disable field controls if the settings need locking, set colors etc
                 Connect.appSettings.UpdateSettingsColumns()

@@ -18,13 +18,14 @@ Public Class FileNameFormat
         delimiter = CStr(dsProgramSettings.Tables(0).Rows(0).Item("FileFormatDelimiter"))
         dateFormat = CStr(dsProgramSettings.Tables(0).Rows(0).Item("FileFormatDateFormat"))
         userText = CStr(dsProgramSettings.Tables(0).Rows(0).Item("FileFormatUserText"))
+        fields = New MsgGlobals.FilenameFormatFieldsEnum() {}
         If dsFormatFields.Tables(0).Rows.Count > 0 Then
             For tCount As Integer = 0 To dsFormatFields.Tables(0).Rows.Count - 1
                 itm = CStr(dsFormatFields.Tables(0).Rows(tCount).Item(0))
                 include = CBool(dsFormatFields.Tables(0).Rows(tCount).Item(1))
                 If include Then
                     ' The array grows by one per included field; if no row is included, fields
-                    ' stays Nothing.
+                    ' stays empty.
                     ReDim Preserve fields(c)
                     fields(c) = modFunctions.GetFileFormatEnum(itm)
                     c = c + 1

@@ -25,6 +25,8 @@ Namespace ExpTreeLib
         Public Event ExpTreeNodeSelected(ByVal SelPath As String, ByVal Item As CShItem)
 
         Private WithEvents tv As New TreeView
+        ' Mono's TreeView forgets its selected node while its window is closed; the tree keeps the item.
+        Private selected As CShItem
 
         Public Sub New()
             tv.Dock = DockStyle.Fill
@@ -46,8 +48,7 @@ Namespace ExpTreeLib
 
         Public ReadOnly Property SelectedItem As CShItem
             Get
-                If tv.SelectedNode Is Nothing Then Return Nothing
-                Return CType(tv.SelectedNode.Tag, CShItem)
+                Return selected
             End Get
         End Property
 
@@ -85,6 +86,7 @@ Namespace ExpTreeLib
 
         Private Sub tv_AfterSelect(ByVal sender As Object, ByVal e As TreeViewEventArgs) Handles tv.AfterSelect
             Dim item As CShItem = CType(e.Node.Tag, CShItem)
+            selected = item
             RaiseEvent ExpTreeNodeSelected(item.Path, item)
         End Sub
 
@@ -113,14 +115,15 @@ Namespace ExpTreeLib
 
         ''' <summary>Lists the directories anew, keeping the selected one selected where it still exists.</summary>
         Public Sub RefreshTree(Optional ByVal root As CShItem = Nothing)
-            Dim selected As CShItem = SelectedItem
+            Dim kept As CShItem = selected
             tv.Nodes.Clear()
+            selected = Nothing
             Dim desktop As TreeNode = NewNode("Desktop", New CShItem("Desktop", False))
             tv.Nodes.Add(desktop)
             Fill(desktop)
             desktop.Expand()
-            If selected IsNot Nothing AndAlso selected.Path <> "Desktop" AndAlso Directory.Exists(selected.Path) Then
-                ExpandANode(selected)
+            If kept IsNot Nothing AndAlso kept.Path <> "Desktop" AndAlso Directory.Exists(kept.Path) Then
+                ExpandANode(kept)
             End If
         End Sub
     End Class

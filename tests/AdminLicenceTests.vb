@@ -12,12 +12,13 @@ Public Class AdminLicenceTests
         Dim app As Outlook.Application = Nothing
         StartAddIn(NewMailbox(), app)
         SetLicence(CRegistration.LicenseTypeEnum.Pro)
-        Dim locked As String = Nothing, title As String = Nothing, mode As String = Nothing, logins As Integer = 0
+        Dim locked As String = Nothing, title As String = Nothing, mode As String = Nothing, logins As Integer = 0, favourites As String = Nothing
         Dim act As Action(Of Form) =
             Sub(f)
                 If TypeOf f Is CdlgMain Then
                     Dim dlg As CdlgMain = CType(f, CdlgMain)
                     title = dlg.Text
+                    favourites = String.Join(",", dlg.lstFavourites.Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("Name"))))
                     locked = (Not dlg.cboDelimiter.Enabled).ToString()
                     dlg.tabWelsaLio.SelectedTab = dlg.tabFileFormat
                     dlg.cmdAdminSettings.PerformClick()
@@ -56,11 +57,14 @@ Public Class AdminLicenceTests
         ' The add-in's next start and the dialog read the network copy.
         Dim netSettings As String = Path.Combine(net, "WelsaLioSettings.xml")
         File.WriteAllText(netSettings, File.ReadAllText(netSettings).Replace("<FileFormatDelimiter>_<", "<FileFormatDelimiter>-<"))
+        File.WriteAllText(Path.Combine(net, "WelsaLioFavourites.xml"), "<WelsaLioFavourites><Favourite><Name>[ None ]</Name><Path></Path></Favourite>" &
+                          "<Favourite><Name>Shared</Name><Path>" & net & "</Path></Favourite></WelsaLioFavourites>")
         StartAddIn(NewMailbox(), app)
         SetLicence(CRegistration.LicenseTypeEnum.Pro)
         Assert.Equal("-", pubFileNameFormat.delimiter)
         messages = OpenMainDialog(app, act)
         Assert.EndsWith("(Network Mode)", title)
+        Assert.Equal("[ None ],Shared", favourites)
         Assert.Equal("True/False", locked)
         Assert.Equal("Settings Mode: NETWORK", mode)
         Assert.Equal({"Sorry, incorrect login. Try again.", "Settings changed, exit WelsaLio to apply changes."}, {messages(0), messages(2)})

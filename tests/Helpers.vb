@@ -36,6 +36,8 @@ Friend Module Helpers
     Friend Function StartAddIn(ByVal mailboxDir As String, ByRef app As Outlook.Application) As Connect
         ' Shared fields outlive a test, as they never outlive a host's run: a new run starts without a dialog.
         Connect.dlgMain = Nothing
+        SaveSettingsLocked = False
+        selectedItem = Nothing
         ' Earlier tests' windows are finalized now, not while this one draws: libgdiplus frees fonts unsafely across threads.
         GC.Collect()
         GC.WaitForPendingFinalizers()

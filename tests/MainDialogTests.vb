@@ -48,4 +48,28 @@ Public Class MainDialogTests
         Assert.Equal("Close", reminder)
         Assert.False(leftOpen)
     End Sub
+
+    <Fact>
+    Public Sub AnImportChosenOnTheReminderRunsOnThatLoad()
+        Dim data As String = NewDataFolder()
+        Dim app As Outlook.Application = Nothing
+        StartAddIn(NewMailbox(), app)
+        SetLicence(CRegistration.LicenseTypeEnum.Trial)
+        Dim answered As Boolean = False, importOffered As Boolean = True
+        Using New ModalAnswer(Sub(f)
+                                  If TypeOf f Is frmReminder Then
+                                      ' The box shows only where the v4 file exists, which it doesn't here.
+                                      CType(f, frmReminder).chkImportV4.Checked = True
+                                      CType(f, frmReminder).btnOK.PerformClick()
+                                      answered = True
+                                  ElseIf answered Then
+                                      importOffered = CType(f, CdlgMain).btnImportv4.Visible
+                                      f.Close()
+                                  End If
+                              End Sub)
+            StandardBar(app).FindControl(Tag:="WelsaLio 2008").Execute()
+        End Using
+        Assert.False(importOffered)
+        Assert.Contains("<ImportStatus>1<", File.ReadAllText(Path.Combine(data, "WelsaLioSettings.xml")))
+    End Sub
 End Class

@@ -115,8 +115,20 @@ Public Class SaveTests
         WithDialog(app, Sub(dlg)
                             shown.Add(dlg.cboDelimiter.Text & "|" & dlg.cboDateFormat.Text & "|" & dlg.cbSaveAsType.Text & "|" & dlg.radOverwriteAlways.Checked)
                             shown.AddRange(dlg.lstFileOptions.CheckedItems.Cast(Of String)())
+                            ' With no field ticked, a name is the subject alone.
+                            dlg.tabWelsaLio.SelectedTab = dlg.tabFileFormat
+                            For Each field As String In {"Date", "Subject", "To"}
+                                Tick(dlg.lstFileOptions, field)
+                            Next
+                            dlg.tabWelsaLio.SelectedTab = dlg.tabBrowse
+                            dlg.ExpTree.ExpandANode(target)
+                            dlg.cmdSaveMessages.PerformClick()
                         End Sub, said)
         Assert.Equal({"Space|yyyyMMdd|.txt|True", "Date", "Subject", "To"}, shown)
+        app = Started(CRegistration.LicenseTypeEnum.Pro)
+        SelectItems(app, "Welcome aboard")
+        Save(app, target)
+        Assert.Equal({"20240306 Team lunch on Friday Test User plus 2.txt", "Team lunch on Friday.txt", "Welcome aboard.txt"}, Names(target))
     End Sub
 End Class
 
@@ -339,7 +351,8 @@ Friend Module SaveHelp
         list.SelectedIndex = i
         Clicked(list)
         list.SetItemChecked(i, Not list.GetItemChecked(i))
-        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        ' No click count: Mono's list box would raise Click again on a mouse up that counts one.
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list, {New MouseEventArgs(MouseButtons.Left, 0, 0, 0, 0)})
     End Sub
 
     ''' <summary>Types into a control that has the focus.</summary>
