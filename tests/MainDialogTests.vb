@@ -52,9 +52,7 @@ Public Class MainDialogTests
     <Fact>
     Public Sub AnImportChosenOnTheReminderRunsOnThatLoad()
         Dim data As String = NewDataFolder()
-        Dim app As Outlook.Application = Nothing
-        StartAddIn(NewMailbox(), app)
-        SetLicence(CRegistration.LicenseTypeEnum.Trial)
+        Dim app As Outlook.Application = Started(CRegistration.LicenseTypeEnum.Trial)
         Dim answered As Boolean = False, importOffered As Boolean = True
         Using New ModalAnswer(Sub(f)
                                   If TypeOf f Is frmReminder Then
