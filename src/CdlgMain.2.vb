@@ -90,6 +90,7 @@ Partial Public Class CdlgMain
                     trvConfiguredFolders.Nodes.Clear()
                     lblPurchaseId.Text = pubRegData.mPurchaseId.value
 
+                    GetFavourites()
                     ' The locks are applied after SetLicenseOptions, so they act on controls the
                     ' licence has already enabled or disabled.
                     If FileFormatLocked = True Then
@@ -98,7 +99,6 @@ Partial Public Class CdlgMain
                     If SaveSettingsLocked = True Then
                         Call LockSaveSettings(True)
                     End If
-                    GetFavourites()
 
                     Select Case importStatus
                         Case ImportStatusEnum.Pending

@@ -12,13 +12,14 @@ Public Class AdminLicenceTests
         Dim app As Outlook.Application = Nothing
         StartAddIn(NewMailbox(), app)
         SetLicence(CRegistration.LicenseTypeEnum.Pro)
-        Dim locked As String = Nothing, title As String = Nothing, mode As String = Nothing, logins As Integer = 0, favourites As String = Nothing
+        Dim locked As String = Nothing, title As String = Nothing, mode As String = Nothing, logins As Integer = 0, favourites As String = Nothing, removeEnabled As Boolean = True
         Dim act As Action(Of Form) =
             Sub(f)
                 If TypeOf f Is CdlgMain Then
                     Dim dlg As CdlgMain = CType(f, CdlgMain)
                     title = dlg.Text
                     favourites = String.Join(",", dlg.lstFavourites.Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("Name"))))
+                    removeEnabled = dlg.cmdRemoveFavourite.Enabled
                     locked = (Not dlg.cboDelimiter.Enabled).ToString()
                     dlg.tabWelsaLio.SelectedTab = dlg.tabFileFormat
                     dlg.cmdAdminSettings.PerformClick()
@@ -65,6 +66,7 @@ Public Class AdminLicenceTests
         messages = OpenMainDialog(app, act)
         Assert.EndsWith("(Network Mode)", title)
         Assert.Equal("[ None ],Shared", favourites)
+        Assert.False(removeEnabled)
         Assert.Equal("True/False", locked)
         Assert.Equal("Settings Mode: NETWORK", mode)
         Assert.Equal({"Sorry, incorrect login. Try again.", "Settings changed, exit WelsaLio to apply changes."}, {messages(0), messages(2)})
