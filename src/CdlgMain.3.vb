@@ -261,9 +261,9 @@ Partial Public Class CdlgMain
             SafeTracer("")
 
             dsFavourites.Clear()
-            ' When save settings are locked, favourites are read from the network folder.
-            ' Otherwise they are read from the local config folder.
-            If SaveSettingsLocked Then
+            ' When save settings are locked in network mode, favourites are read from the
+            ' network folder. Otherwise they are read from the local config folder.
+            If SaveSettingsLocked And NetPath.Length > 0 Then
                 dsFavourites.ReadXml(NetPath & "\" & "WelsaLioFavourites.xml")
             Else
                 dsFavourites.ReadXml(ConfigPath & "\" & "WelsaLioFavourites.xml")

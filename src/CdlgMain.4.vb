@@ -344,9 +344,9 @@ Partial Public Class CdlgMain
             ' the read fails, the error is only logged and the tables stay empty.
             dsConfiguredFolders.Clear()
 
-            ' Locked settings are read from the network path, but AddToConfiguredFolders and
-            ' MFSaveOptions always write to ConfigPath.
-            If SaveSettingsLocked Then
+            ' Locked settings are read from the network path in network mode, but
+            ' AddToConfiguredFolders and MFSaveOptions always write to ConfigPath.
+            If SaveSettingsLocked And NetPath.Length > 0 Then
                 dsConfiguredFolders.ReadXml(NetPath & "\WelsaLioConfiguredFolders.xml")
             Else
                 dsConfiguredFolders.ReadXml(ConfigPath & "\WelsaLioConfiguredFolders.xml")
@@ -540,8 +540,8 @@ Partial Public Class CdlgMain
         Dim newNode As TreeNode
         Dim oFolder As Outlook.MAPIFolder
         Dim intConfiguredFolders As DataRow() = Nothing
-        ' Static, so it is kept across calls on this form, as in AddChildren.
-        Static blnNodeCheck As Boolean = True
+        ' Starts True on each call, as in AddChildren.
+        Dim blnNodeCheck As Boolean = True
 
         Try
             SafeTracer("")
@@ -611,9 +611,9 @@ Partial Public Class CdlgMain
         Dim oFolder As Outlook.MAPIFolder
         Dim intConfiguredFolders As DataRow() = Nothing
         Dim blnAddFolder As Boolean
-        ' Static, so one flag is shared by every recursion level and every later call on this
-        ' form. Once set False it stays False, and each result is ANDed with the subtree's.
-        Static blnNodeCheck As Boolean = True
+        ' Starts True on each call, so a warning once given is not repeated after the file is
+        ' mended. Each result is ANDed with the subtree's.
+        Dim blnNodeCheck As Boolean = True
 
         Try
             SafeTracer("")
@@ -623,71 +623,76 @@ Partial Public Class CdlgMain
             folderName = ""
 
             For Each oFolder In list
+                Try
 
-                blnAddFolder = True
+                    blnAddFolder = True
 
-                'Don't add the public folders if the licence is Standard or less
-                If oFolder.FolderPath.Contains("Public Folders") And pubRegData.mLicenceType.value < 5 Then
-                    SafeTracer("Folder: " & oFolder.FolderPath)
+                    'Don't add the public folders if the licence is Standard or less
+                    If oFolder.FolderPath.Contains("Public Folders") And pubRegData.mLicenceType.value < 5 Then
+                        SafeTracer("Folder: " & oFolder.FolderPath)
 
-                    blnAddFolder = False
-                End If
-
-                If blnAddFolder Then
-                    'If the folder is either a Mail folder or Post folder
-
-                    If oFolder.DefaultItemType = Outlook.OlItemType.olMailItem Or oFolder.DefaultItemType = Outlook.OlItemType.olPostItem Then
-
-                        folderID = oFolder.EntryID
-                        SafeTracer("Folder: " & oFolder.FolderPath & ", entryId: " & folderID)
-
-                        ' A dataset with no tables means the XML was not read. The folder is still
-                        ' added, unmapped, and the corrupt warning is raised.
-                        If dsConfiguredFolders.Tables.Count > 0 Then
-
-                            intConfiguredFolders = dsConfiguredFolders.Tables(0).Select("FolderID = '" & folderID & "'")
-
-                            If intConfiguredFolders.Length > 0 Then
-
-                                strSaveConfiguredFolder = intConfiguredFolders(0)("ConfiguredPath").ToString
-                                UpdateConfiguredFolders(oFolder.EntryID)
-                            Else
-                                strSaveConfiguredFolder = ""
-                            End If
-
-                        Else
-                            blnNodeCheck = False
-                            strSaveConfiguredFolder = ""
-                            SafeTracer("WelsaLioConfiguredFolders.xml is corrupt")
-                        End If
-                        newNode = root.Nodes.Add(oFolder.Name)
-                        'Added the save folder path after the comma for a configured folder
-                        newNode.Tag = oFolder.EntryID.ToString & "," & strSaveConfiguredFolder
-                        SafeTracer("Check Parent")
-                        ' Stores sit directly under the NameSpace and get image 1 whatever their
-                        ' mapping.
-                        If TypeOf oFolder.Parent Is Outlook.NameSpace Then
-                            newNode.ImageIndex = 1
-                            newNode.SelectedImageIndex = 1
-                        Else
-                            ' Image 2 means unmapped, 3 mapped with an existing directory, 4
-                            ' mapped but the directory is missing. Other handlers rely on 3.
-                            If strSaveConfiguredFolder > "" Then
-                                If Not IO.Directory.Exists(strSaveConfiguredFolder) Then
-                                    newNode.ImageIndex = 4
-                                    newNode.SelectedImageIndex = 4
-                                Else
-                                    newNode.ImageIndex = 3
-                                    newNode.SelectedImageIndex = 3
-                                End If
-                            Else
-                                newNode.ImageIndex = 2
-                                newNode.SelectedImageIndex = 2
-                            End If
-                        End If
-                        blnNodeCheck = blnNodeCheck And AddChildren(newNode, oFolder.Folders)
+                        blnAddFolder = False
                     End If
-                End If
+
+                    If blnAddFolder Then
+                        'If the folder is either a Mail folder or Post folder
+
+                        If oFolder.DefaultItemType = Outlook.OlItemType.olMailItem Or oFolder.DefaultItemType = Outlook.OlItemType.olPostItem Then
+
+                            folderID = oFolder.EntryID
+                            SafeTracer("Folder: " & oFolder.FolderPath & ", entryId: " & folderID)
+
+                            ' A dataset with no tables means the XML was not read. The folder is still
+                            ' added, unmapped, and the corrupt warning is raised.
+                            If dsConfiguredFolders.Tables.Count > 0 Then
+
+                                intConfiguredFolders = dsConfiguredFolders.Tables(0).Select("FolderID = '" & folderID & "'")
+
+                                If intConfiguredFolders.Length > 0 Then
+
+                                    strSaveConfiguredFolder = intConfiguredFolders(0)("ConfiguredPath").ToString
+                                    UpdateConfiguredFolders(oFolder.EntryID)
+                                Else
+                                    strSaveConfiguredFolder = ""
+                                End If
+
+                            Else
+                                blnNodeCheck = False
+                                strSaveConfiguredFolder = ""
+                                SafeTracer("WelsaLioConfiguredFolders.xml is corrupt")
+                            End If
+                            newNode = root.Nodes.Add(oFolder.Name)
+                            'Added the save folder path after the comma for a configured folder
+                            newNode.Tag = oFolder.EntryID.ToString & "," & strSaveConfiguredFolder
+                            SafeTracer("Check Parent")
+                            ' Stores sit directly under the NameSpace and get image 1 whatever their
+                            ' mapping.
+                            If TypeOf oFolder.Parent Is Outlook.NameSpace Then
+                                newNode.ImageIndex = 1
+                                newNode.SelectedImageIndex = 1
+                            Else
+                                ' Image 2 means unmapped, 3 mapped with an existing directory, 4
+                                ' mapped but the directory is missing. Other handlers rely on 3.
+                                If strSaveConfiguredFolder > "" Then
+                                    If Not IO.Directory.Exists(strSaveConfiguredFolder) Then
+                                        newNode.ImageIndex = 4
+                                        newNode.SelectedImageIndex = 4
+                                    Else
+                                        newNode.ImageIndex = 3
+                                        newNode.SelectedImageIndex = 3
+                                    End If
+                                Else
+                                    newNode.ImageIndex = 2
+                                    newNode.SelectedImageIndex = 2
+                                End If
+                            End If
+                            blnNodeCheck = blnNodeCheck And AddChildren(newNode, oFolder.Folders)
+                        End If
+                    End If
+                Catch ex As System.Exception
+                    ' A folder that can't be read is left out and traced; its siblings are still added.
+                    SafeTracerEx(ex.Message & ", entryId: " & folderID)
+                End Try
             Next
 
             AddChildren = blnNodeCheck
@@ -801,12 +806,17 @@ Partial Public Class CdlgMain
 
                     dsConfiguredFolders.WriteXml(ConfigPath & "\WelsaLioConfiguredFolders.xml")
 
-                    ' Image 3 marks the node as mapped, which cmdSaveMappedFolders tests for. Here
-                    ' the Tag gets the folder name after the comma, where AddChildren puts the
-                    ' save path.
-                    trvConfiguredFolders.SelectedNode.Tag = lblSelectedFolderID.Text & "," & lblSelectedFolderName.Text
-                    trvConfiguredFolders.SelectedNode.SelectedImageIndex = 3
-                    trvConfiguredFolders.SelectedNode.ImageIndex = 3
+                    ' As in AddChildren, the Tag keeps the save path after the comma, and the image
+                    ' is 3 (mapped, which cmdSaveMappedFolders tests for) only while the directory
+                    ' exists, 4 when it is missing, and 2 for a folder without a save path.
+                    If lblMappedPath.Text.Equals("Not Configured") Then
+                        trvConfiguredFolders.SelectedNode.Tag = lblSelectedFolderID.Text & ","
+                        trvConfiguredFolders.SelectedNode.ImageIndex = ImageEnum.MailNotMapped
+                    Else
+                        trvConfiguredFolders.SelectedNode.Tag = lblSelectedFolderID.Text & "," & lblMappedPath.Text
+                        trvConfiguredFolders.SelectedNode.ImageIndex = If(IO.Directory.Exists(lblMappedPath.Text), ImageEnum.MailMapped, ImageEnum.MailWarning)
+                    End If
+                    trvConfiguredFolders.SelectedNode.SelectedImageIndex = trvConfiguredFolders.SelectedNode.ImageIndex
 
                     trvConfiguredFolders.Refresh()
 

@@ -53,7 +53,7 @@ Partial Public Class CdlgMain
                     rows(0).Item("OverwriteAsk") = "True"
                 End If
                 If TypeOf (rows(0).Item("SaveAllCopy")) Is DBNull Then
-                    rows(0).Item("SaveAllCopy") = "True"
+                    rows(0).Item("SaveAllCopy") = "False"
                 End If
                 If TypeOf (rows(0).Item("DeleteMail")) Is DBNull Then
                     rows(0).Item("DeleteMail") = "False"

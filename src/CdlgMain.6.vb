@@ -370,7 +370,7 @@ Partial Public Class CdlgMain
                     dsFavourites.Tables(0).Rows.Add(drNew)
                     Call SaveFavourites()
                     'Select the new favourite
-                    intRow = lstFavourites.FindString(strNewFavourite)
+                    intRow = lstFavourites.FindStringExact(strNewFavourite)
                     If intRow > 0 Then lstFavourites.SetSelected(intRow, True)
                 Else
                     MsgBox("Sorry a favourite with that name already exists.", MsgBoxStyle.Exclamation, "WelsaLio")
@@ -426,9 +426,8 @@ Partial Public Class CdlgMain
                         Call SaveFavourites()
 
                         'Select the new favourite
-                        intRow = lstFavourites.FindString(strNewFavourite)
-                        ' As when adding, this is a prefix match, and position 0 is never
-                        ' selected.
+                        intRow = lstFavourites.FindStringExact(strNewFavourite)
+                        ' As when adding, position 0 is never selected.
                         If intRow > 0 Then lstFavourites.SetSelected(intRow, True)
                     Else
                         MsgBox("Sorry a favourite with that name already exists.", MsgBoxStyle.Exclamation, "WelsaLio")
@@ -706,7 +705,8 @@ Partial Public Class CdlgMain
     ''' items.
     ''' </summary>
     Private Sub EnableFavouriteButtons(ByVal flag As Boolean)
-        cmdRemoveFavourite.Enabled = flag
+        ' Remove stays off while save settings are locked, as LockSaveSettings leaves it.
+        cmdRemoveFavourite.Enabled = flag And Not SaveSettingsLocked
         cmdSaveMessages.Enabled = flag
         cmdEditFavourite.Enabled = flag
     End Sub

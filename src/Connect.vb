@@ -586,7 +586,7 @@ Public Class Connect
                 Else
                     ' Skipped items are reported as unsaved only when messages are being
                     ' saved; in attachments-only mode they are not counted.
-                    If pubSaveOptions.saveAttachments <> SaveAttachmentsEnum.Attachments Then
+                    If saveOptions.saveAttachments <> SaveAttachmentsEnum.Attachments Then
                         messageStats.intNonMailItemsNotSaved += 1
                     End If
 
@@ -1411,8 +1411,8 @@ saveFailed:
 
         objMessageCopy = DirectCast(objMessage.Copy, Microsoft.Office.Interop.Outlook.MailItem)
         ' The copy is moved into the temporary folder so it can be stripped there and then
-        ' disposed of along with the folder.
-        objMessageCopy.Move(objTempFolder)
+        ' disposed of along with the folder. Move returns the moved item, which is used from here.
+        objMessageCopy = DirectCast(objMessageCopy.Move(objTempFolder), Microsoft.Office.Interop.Outlook.MailItem)
 
         colAttachments = objMessageCopy.Attachments
 

@@ -174,6 +174,8 @@ Public Class Proxy
 
         Catch ex As Exception
             Return False
+        Finally
+            proxyDialog.Dispose()
         End Try
         Return changed
     End Function
@@ -204,9 +206,9 @@ Public Class WebProxy_Interface
 
         Set(ByVal Value As System.Net.ICredentials)
 
-            ' if value isn't the credentials currently 
+            ' if value is the credentials currently 
             ' being used by the system don't bother setting it 
-            If iCredentials Is Value Then iCredentials = Value
+            If iCredentials IsNot Value Then iCredentials = Value
 
         End Set
 

@@ -562,8 +562,8 @@ Public Class OLMailItem
         ' Copy message to ensure original is not altered
         objCopyMailItem = CType(objMessage.Copy, Outlook.MailItem)
 
-        ' Move message to drafts
-        objCopyMailItem.Move(objDestination)
+        ' Move message to drafts; the moved item is the one to work on
+        objCopyMailItem = CType(objCopyMailItem.Move(objDestination), Outlook.MailItem)
 
         ' Remove attachments from message
         objAttachments = objCopyMailItem.Attachments

@@ -393,7 +393,7 @@ Public Class dlgMain
                     ' Enable user defined text if selected
                     If strItem = "User defined" And blnChecked = True Then
                         txtDefaultUserText.Enabled = True
-                    Else
+                    ElseIf strItem = "User defined" Then
                         txtDefaultUserText.Enabled = False
                     End If
                 Next
@@ -841,7 +841,8 @@ Public Class dlgMain
     Private Sub lstFavourites_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstFavourites.SelectedIndexChanged
         ' Browse to selected favourite
         If lstFavourites.Text <> "[ None ]" And lstFavourites.SelectedValue IsNot Nothing Then
-            cmdRemoveFavourite.Enabled = True
+            ' Remove stays off while save settings are locked.
+            cmdRemoveFavourite.Enabled = Not SaveSettingsLocked
             txtFullPath.Text = lstFavourites.SelectedValue.ToString
 
             ' Check folder still exists or show error.
@@ -865,7 +866,9 @@ Public Class dlgMain
         Try
             If txtFullPath.Text > "" Then
                 strInput = InputBox("Enter new folder name. Must not contain /\*?<>|:""", "New Folder")
-                If Len(strInput) > 0 Then
+                ' A refused name is asked for again.
+                Do While Len(strInput) > 0
+                    blnIsInvalid = False
                     ' These are the characters Windows does not allow in file or folder names.
                     If InStr(strInput, """") > 0 Then
                         blnIsInvalid = True
@@ -914,9 +917,10 @@ Public Class dlgMain
                         System.IO.Directory.CreateDirectory(txtFullPath.Text & "\" & strInput)
                         ExpTree.RefreshTree()
                         ExpTree.ExpandANode(txtFullPath.Text & "\" & strInput)
+                        Exit Do
                     End If
 
-                End If
+                Loop
 
             Else
                 MsgBox("Use the explorer above to highlight parent folder.")
@@ -1083,9 +1087,11 @@ Public Class dlgMain
 
             If intConfiguredFolderIndex > -1 Then
                 dsConfiguredFolders.Tables(0).Rows(intConfiguredFolderIndex).Delete()
+                ' Accepted at once, so the next search no longer meets the deleted row.
+                dsConfiguredFolders.AcceptChanges()
             End If
 
-            'Save updated configured folders information & reload
+            'Save updated configured folders information
             dsConfiguredFolders.WriteXml(ConfigPath & "\WelsaLioConfiguredfolders.xml")
             lblConfiguredFolderSetup.Text = "Mail Folder:" & Chr(13) & Chr(10) & lblSelectedFolderName.Text & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Path:" & Chr(13) & Chr(10) & "Not Configured"
             ' The trailing comma is kept so trvConfiguredFolders_NodeMouseClick still finds

@@ -74,8 +74,9 @@ Public Class frmAdminSettings
     End Sub
 
     Private Sub cmdBrowsePath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdBrowsePath.Click
-        Me.dlgBrowseFolder.ShowDialog()
-        Me.txtNetworkXMLPath.Text = Me.dlgBrowseFolder.SelectedPath
+        If Me.dlgBrowseFolder.ShowDialog() = DialogResult.OK Then
+            Me.txtNetworkXMLPath.Text = Me.dlgBrowseFolder.SelectedPath
+        End If
 
     End Sub
 
@@ -127,8 +128,9 @@ Public Class frmAdminSettings
             Connect.dlgMain.LockSaveSettings(Me.chkLockSaveSettings.Checked)
             Me.Close()
         Catch ex As Exception
-            ' Failures are only traced and the form stays open.
+            ' The form stays open and the user is told what failed.
             SafeTracerEx(ex.Message)
+            MsgBox("Unable to copy the settings: " & ex.Message)
         End Try
     End Sub
 
@@ -156,15 +158,16 @@ Public Class frmAdminSettings
 
                 MsgBox("Settings changed, exit WelsaLio to apply changes.")
 
+                ' Locks are cleared in memory only when the switch to local mode was accepted.
+                FileFormatLocked = False
+                SaveSettingsLocked = False
+                Connect.dlgMain.LockFileFormatSettings(False)
+                Connect.dlgMain.LockSaveSettings(False)
             End If
-            ' Locks are cleared in memory even when the warning was cancelled.
-            FileFormatLocked = False
-            SaveSettingsLocked = False
-            Connect.dlgMain.LockFileFormatSettings(False)
-            Connect.dlgMain.LockSaveSettings(False)
             Me.Close()
         Catch ex As Exception
             SafeTracerEx(ex.Message)
+            MsgBox("Unable to copy the settings: " & ex.Message)
         End Try
     End Sub
 End Class

@@ -12,23 +12,14 @@ Public Class frmAutoBackupSettings
     End Sub
 
     Private Sub frmAutoBackupSettings_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' Only the Remote tier loads the stored FTP values into the fields. On other tiers they
-        ' keep the designer defaults (port "21", the rest blank), and saving writes those.
+        ' What can be edited depends on the tier. The stored values are loaded for every tier
+        ' below, so saving writes back what a disabled group holds unchanged.
         Select Case pubRegData.mLicenceType.value
             Case CRegistration.LicenseTypeEnum.Remote
                 grpFTPSettings.Text = "FTP Backup"
                 grpFTPSettings.Enabled = True
                 grpAutoBackup.Text = "Local/Network Backup"
                 grpAutoBackup.Enabled = True
-
-                'set values for fields
-                chkEnableAutoFTPBackup.Checked = FTPAutoBackupEnabled
-                txtFTPHost.Text = FTPAutoBackupHost
-                txtFTPUsername.Text = FTPAutoBackupUsername
-                txtFTPPassword.Text = FTPAutoBackupPassword
-                txtFTPPort.Text = FTPAutoBackupPort
-                txtFTPInboxFolder.Text = FTPAutoInboxBackupPath
-                txtFTPSentItemsFolder.Text = FTPAutoSentBackupPath
             Case CRegistration.LicenseTypeEnum.Pro
                 grpFTPSettings.Text = "FTP Backup (Remote License Only)"
                 grpFTPSettings.Enabled = False
@@ -65,9 +56,16 @@ Public Class frmAutoBackupSettings
 
         'set values for fields
         chkEnableAutoBackup.Checked = AutoBackupEnabled
-        ' Local settings are loaded for every tier, even when their group is disabled.
+        ' Local and FTP settings are loaded for every tier, even when their group is disabled.
         txtInboxPath.Text = AutoInboxBackupPath
         txtSentItemsPath.Text = AutoSentBackupPath
+        chkEnableAutoFTPBackup.Checked = FTPAutoBackupEnabled
+        txtFTPHost.Text = FTPAutoBackupHost
+        txtFTPUsername.Text = FTPAutoBackupUsername
+        txtFTPPassword.Text = FTPAutoBackupPassword
+        txtFTPPort.Text = FTPAutoBackupPort
+        txtFTPInboxFolder.Text = FTPAutoInboxBackupPath
+        txtFTPSentItemsFolder.Text = FTPAutoSentBackupPath
 
 
     End Sub
@@ -178,8 +176,9 @@ Public Class frmAutoBackupSettings
             ' Reached only when everything above succeeds. On an exception the dialog stays open.
             Me.Close()
         Catch excError As Exception
-            ' The message is only traced, and the user gets no prompt.
+            ' The dialog stays open and the user is told that nothing was saved.
             SafeTracerEx(excError.Message)
+            MsgBox("Unable to save the settings: " & excError.Message)
         End Try
     End Sub
 

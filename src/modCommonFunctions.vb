@@ -384,8 +384,9 @@ Module modCommonFunctions
             Dim fInfo As New IO.FileInfo(fileName)
             Dim fsecurity As Security.AccessControl.FileSecurity = fInfo.GetAccessControl()
             ' Modify grants read, write and delete. SetAccessRule replaces any existing allow rule
-            ' for the same account rather than adding a second one.
-            Dim rule As New Security.AccessControl.FileSystemAccessRule("users", System.Security.AccessControl.FileSystemRights.Modify, System.Security.AccessControl.AccessControlType.Allow) 'modify to add read & write access
+            ' for the same account rather than adding a second one. The built-in Users group is
+            ' named by its SID, which holds whatever the group is called on this system.
+            Dim rule As New Security.AccessControl.FileSystemAccessRule(New Security.Principal.SecurityIdentifier(Security.Principal.WellKnownSidType.BuiltinUsersSid, Nothing), System.Security.AccessControl.FileSystemRights.Modify, System.Security.AccessControl.AccessControlType.Allow) 'modify to add read & write access
             fsecurity.SetAccessRule(rule)
             fInfo.SetAccessControl(fsecurity)
         Catch ex As Exception

@@ -98,10 +98,11 @@ Module modFunctions
                             Dlm = True
                         End If
                         ' This counts every entry in Recipients. It is appended even when To is
-                        ' empty, and then no delimiter follows it. Example: To "Ann; Bob; Cy" with
+                        ' empty, and a delimiter then follows it. Example: To "Ann; Bob; Cy" with
                         ' three recipients gives "Ann plus 2".
                         If objMessage.Recipients.Count > 1 Then
                             Filename = Filename & " plus " & objMessage.Recipients.Count - 1
+                            Dlm = True
                         End If
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffFrom
                         If Len(objMessage.SenderName) > 0 Then
@@ -135,7 +136,7 @@ Module modFunctions
             If fileNameFormat.delimiter.Length > 0 AndAlso Filename.EndsWith(fileNameFormat.delimiter) Then
                 ' This runs after cleaning, so a delimiter that CleanFolderOrFilename rewrites,
                 ' such as "#" or ":", no longer matches here.
-                Filename = Filename.Substring(0, Len(Filename) - 1)
+                Filename = Filename.Substring(0, Len(Filename) - fileNameFormat.delimiter.Length)
             End If
         Catch excep As Exception
             SafeTracerEx(excep.Message)

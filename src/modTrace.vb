@@ -38,10 +38,9 @@ Module modTrace
         Try
             ' The file is opened and closed on every call, so no handle is held between lines. A
             ' failure drops the line instead of reaching the caller.
-            Dim f As New StreamWriter(MyDataPath & traceFileName1, True)
-            f.WriteLine(CStr(Date.UtcNow) + ": " & txt.Trim)
-
-            f.Close()
+            Using f As New StreamWriter(MyDataPath & traceFileName1, True)
+                f.WriteLine(CStr(Date.UtcNow) + ": " & txt.Trim)
+            End Using
         Catch ex As Exception
             ' probably file is being written to by another thread simultaneously
         End Try
@@ -49,10 +48,9 @@ Module modTrace
 
     Public Sub TracerFileOnly(ByVal txt As String)
         Try
-            Dim f As New StreamWriter(MyDataPath & traceFileName1, True)
-            f.WriteLine(CStr(Date.UtcNow) + ": " & txt.Trim)
-
-            f.Close()
+            Using f As New StreamWriter(MyDataPath & traceFileName1, True)
+                f.WriteLine(CStr(Date.UtcNow) + ": " & txt.Trim)
+            End Using
         Catch ex As Exception
             ' probably file is being written to by another thread simultaneously
         End Try
@@ -68,15 +66,17 @@ Module modTrace
             ' Waits at most five seconds. If the lock is not obtained, the line is dropped.
             gotLock = Monitor.TryEnter(tracerLock, 5000)
             If gotLock Then
+                Try
+                    ' Frame 1 is the method that called SafeTracer.
+                    Dim st As New System.Diagnostics.StackTrace()
 
-                ' Frame 1 is the method that called SafeTracer.
-                Dim st As New System.Diagnostics.StackTrace()
+                    ' determine caller, mark as LastMethod
+                    strLastMethod = strLastMethod & st.GetFrame(1).GetMethod().ReflectedType.Name & "::" & st.GetFrame(1).GetMethod().Name
 
-                ' determine caller, mark as LastMethod
-                strLastMethod = strLastMethod & st.GetFrame(1).GetMethod().ReflectedType.Name & "::" & st.GetFrame(1).GetMethod().Name
-
-                Tracer(strLastMethod & If(txt.Equals(""), "", " - ") & txt)
-                Monitor.Exit(tracerLock)
+                    Tracer(strLastMethod & If(txt.Equals(""), "", " - ") & txt)
+                Finally
+                    Monitor.Exit(tracerLock)
+                End Try
             End If
         Catch ex As Exception
             ' probably file is being written to by another thread simultaneously
@@ -95,21 +95,23 @@ Module modTrace
             If ConfigPath IsNot Nothing Then
                 gotLock = Monitor.TryEnter(tracerLock, 5000)
                 If gotLock Then
+                    Try
+                        Dim st As New System.Diagnostics.StackTrace()
+                        ' Walks from the outermost frame down to frame 1, so the chain reads root
+                        ' caller first and leaves out SafeTracerEx itself.
+                        For i As Integer = st.GetFrames.Length - 1 To 1 Step -1
 
-                    Dim st As New System.Diagnostics.StackTrace()
-                    ' Walks from the outermost frame down to frame 1, so the chain reads root
-                    ' caller first and leaves out SafeTracerEx itself.
-                    For i As Integer = st.GetFrames.Length - 1 To 1 Step -1
+                            strLastMethod = strLastMethod & st.GetFrame(i).GetMethod().ReflectedType.Name & "::" & st.GetFrame(i).GetMethod().Name & " - "
 
-                        strLastMethod = strLastMethod & st.GetFrame(i).GetMethod().ReflectedType.Name & "::" & st.GetFrame(i).GetMethod().Name & " - "
+                            If st.GetFrame(1).GetFileName <> Nothing Then
+                                strLastFile = strLastFile & i & ": " & st.GetFrame(1).GetFileName().ToString()
+                            End If
+                        Next
 
-                        If st.GetFrame(1).GetFileName <> Nothing Then
-                            strLastFile = strLastFile & i & ": " & st.GetFrame(1).GetFileName().ToString()
-                        End If
-                    Next
-
-                    Tracer(strLastMethod & txt)
-                    Monitor.Exit(tracerLock)
+                        Tracer(strLastMethod & txt)
+                    Finally
+                        Monitor.Exit(tracerLock)
+                    End Try
                 End If
             End If
         Catch ex As Exception

@@ -20,6 +20,10 @@ Public Class AdminLicenceTests
                     title = dlg.Text
                     favourites = String.Join(",", dlg.lstFavourites.Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("Name"))))
                     removeEnabled = dlg.cmdRemoveFavourite.Enabled
+                    If dlg.lstFavourites.Items.Count > 1 Then
+                        dlg.lstFavourites.SelectedIndex = 1
+                        removeEnabled = removeEnabled Or dlg.cmdRemoveFavourite.Enabled
+                    End If
                     locked = (Not dlg.cboDelimiter.Enabled).ToString()
                     dlg.tabWelsaLio.SelectedTab = dlg.tabFileFormat
                     dlg.cmdAdminSettings.PerformClick()
@@ -72,6 +76,51 @@ Public Class AdminLicenceTests
         Assert.Equal({"Sorry, incorrect login. Try again.", "Settings changed, exit WelsaLio to apply changes."}, {messages(0), messages(2)})
         local = SettingsRow(data)
         Assert.Equal({"", "False", "False", "-"}, {local("NetPath"), local("AdminLocked"), local("AdminLockedFolders"), local("FileFormatDelimiter")})
+    End Sub
+
+    <Fact>
+    Public Sub LocksWithoutANetworkPathACancelledRetrieveAndAFailedCopy()
+        Dim data As String = NewDataFolder()
+        Dim net As String = Directory.CreateDirectory(Path.Combine(data, "net")).FullName
+        Dim settings As String = Path.Combine(data, "WelsaLioSettings.xml")
+        File.WriteAllText(settings, File.ReadAllText(settings).Replace("<AdminLockedFolders>False<", "<AdminLockedFolders>True<"))
+        Dim app As Outlook.Application = Nothing
+        StartAddIn(NewMailbox(), app)
+        SetLicence(CRegistration.LicenseTypeEnum.Pro)
+        Dim favourites As String = Nothing
+        OpenMainDialog(app, Sub(f)
+                                favourites = String.Join(",", CType(f, CdlgMain).lstFavourites.Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("Name"))))
+                                f.Close()
+                            End Sub)
+        Assert.Equal("[ None ]", favourites)
+
+        ' The retrieve's warning is cancelled; the copy to the network folder fails on a missing file.
+        NetPath = net : FileFormatLocked = True : SaveSettingsLocked = True
+        File.Delete(Path.Combine(data, "WelsaLioFavourites.xml"))
+        Dim said As New List(Of String)
+        Dim answer As Action(Of Form) =
+            Sub(f)
+                Dim text As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                If text IsNot Nothing Then
+                    said.Add(CStr(text.GetValue(f)))
+                    ClickButton(f, If(said.Count = 1, "Cancel", "OK"))
+                ElseIf f.Tag Is Nothing Then
+                    f.Tag = "seen"
+                    Dim admin As frmAdminSettings = CType(f, frmAdminSettings)
+                    f.BeginInvoke(New MethodInvoker(Sub()
+                                                        If admin.cmdRetrieveSettings.Visible Then admin.cmdRetrieveSettings.PerformClick() Else admin.cmdCopyLocal.PerformClick()
+                                                        If admin.Visible Then admin.Close()
+                                                    End Sub))
+                End If
+            End Sub
+        Using New ModalAnswer(answer)
+            Call New frmAdminSettings().ShowDialog()
+            Assert.True(FileFormatLocked And SaveSettingsLocked)
+            FileFormatLocked = False : SaveSettingsLocked = False
+            Call New frmAdminSettings().ShowDialog()
+        End Using
+        Assert.Equal(3, said.Count)
+        Assert.Contains("WelsaLioFavourites.xml", said(2))
     End Sub
 
     <Fact>

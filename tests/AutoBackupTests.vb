@@ -56,6 +56,36 @@ Public Class AutoBackupTests
     End Sub
 
     <Fact>
+    Public Sub TrialSavingTheDialogKeepsTheStoredFtpSettings()
+        Dim data As String = NewDataFolder()
+        StoreSettings(data, False, "", "", True, 2121)
+        Dim app As Outlook.Application = Nothing
+        StartAddIn(NewMailbox(), app)
+        SetLicence(CRegistration.LicenseTypeEnum.Trial)
+        Dim opened As Boolean = False
+        Dim answer As Action(Of Form) = Nothing
+        answer = Sub(f)
+                     If Not f Is Application.OpenForms.Cast(Of Form)().Last(Function(o) o.Modal AndAlso o.Visible) Then Return
+                     If BoxText(f) IsNot Nothing OrElse TypeOf f Is frmReminder OrElse opened AndAlso TypeOf f Is CdlgMain Then
+                         f.Close()
+                     ElseIf TypeOf f Is frmAutoBackupSettings Then
+                         Click(f, "Save Changes", answer)
+                     Else
+                         opened = True
+                         CType(f, CdlgMain).tabWelsaLio.SelectedTab = CType(f, CdlgMain).tabFileFormat
+                         Click(f, "Auto Backup Settings", answer)
+                     End If
+                 End Sub
+        Using New ModalAnswer(answer)
+            StandardBar(app).FindControl(Tag:="WelsaLio 2008").Execute()
+        End Using
+        Dim ds As New DataSet
+        ds.ReadXml(Path.Combine(data, "WelsaLioSettings.xml"))
+        Assert.Equal({"True", "127.0.0.1", "2121"}, {CStr(ds.Tables(0).Rows(0)(15)), New Crypto().Decrypt(CStr(ds.Tables(0).Rows(0)(16))), New Crypto().Decrypt(CStr(ds.Tables(0).Rows(0)(19)))})
+        Assert.Equal({"True", "127.0.0.1", "2121"}, {CStr(FTPAutoBackupEnabled), FTPAutoBackupHost, FTPAutoBackupPort})
+    End Sub
+
+    <Fact>
     Public Sub NewMailIsSavedInTheBackupPathAndUploadedToTheFtpServer()
         Dim data As String = NewDataFolder()
         Dim server As String = Directory.CreateDirectory(Path.Combine(data, "ftp")).FullName

@@ -18,4 +18,13 @@ Public Class ConnectTests
         addin.OnBeginShutdown(New Object() {})
         Assert.Null(StandardBar(app).FindControl(Tag:="WelsaLio 2008"))
     End Sub
+
+    <Fact>
+    Public Sub ALineThatFailsToTraceLeavesTheTraceOpenToOtherThreads()
+        Dim data As String = NewDataFolder()
+        modTrace.SetTrace("trace")
+        modTrace.SafeTracer(Nothing)
+        Task.Run(Sub() modTrace.SafeTracer("after")).Wait()
+        Assert.Contains("after", File.ReadAllText(Path.Combine(data, "trace.log")))
+    End Sub
 End Class

@@ -143,13 +143,13 @@ Public Class MappedFolderTests
         OnMappedFoldersTab(app, Sub(dlg)
                                     shown.Add(XElement.Load(file).ToString())
                                     dlg.trvConfiguredFolders.SelectedNode = Node(dlg, "Projects")
-                                    shown.Add(dlg.cboMFDelimiter.Text & " " & dlg.cboMFDateFormat.Text & " " & String.Join(",", dlg.lstMFFileOptions.CheckedItems.Cast(Of String)()))
+                                    shown.Add(dlg.cboMFDelimiter.Text & " " & dlg.cboMFDateFormat.Text & " " & String.Join(",", dlg.lstMFFileOptions.CheckedItems.Cast(Of String)()) & " " & dlg.radMFOverwriteAsk.Checked)
                                     dlg.cmdClearSavePath.PerformClick()
                                 End Sub)
         Dim projects As XElement = XElement.Parse(shown(0)).Element("ConfiguredFolder")
-        Assert.Equal({"False", "-", "yyyy MM dd HH mm ss", "", "False", "False", "True", "False", "True", "False", "True", "False", "0", "0"},
+        Assert.Equal({"False", "-", "yyyy MM dd HH mm ss", "", "False", "False", "True", "False", "True", "False", "False", "False", "0", "0"},
                      {"UseDefaultOptions", "FileFormatDelimiter", "FileFormatDateFormat", "FileFormatUserText", "TruncateAlways", "TruncateNever", "TruncateAsk", "OverwriteAlways", "OverwriteAsk", "OverwriteNever", "SaveAllCopy", "DeleteMail", "SaveAsType", "SaveAttachments"}.Select(Function(n) projects.Element(n).Value))
-        Assert.Equal("- yyyy MM dd HH mm ss Date,From,To,Subject,User defined,Attachment Filename", shown(1))
+        Assert.Equal("- yyyy MM dd HH mm ss Date,From,To,Subject,User defined,Attachment Filename True", shown(1))
 
         Connect.dlgMain = Nothing
         Dim asked As New List(Of String)
@@ -227,6 +227,9 @@ Public Class MappedFolderTests
         Dim asked As New List(Of String)
         OnMappedFoldersTab(app, Sub(dlg)
                                     dlg.trvConfiguredFolders.SelectedNode = Node(dlg, "Drafts")
+                                    ' A changed option keeps the node's save path and its missing-directory mark.
+                                    Click(dlg.radMFOverwriteNever)
+                                    Assert.Equal(Path.Combine(data, "gone") & " 4", Node(dlg, "Drafts").Tag.ToString().Split(","c)(1) & " " & Node(dlg, "Drafts").ImageIndex)
                                     dlg.cbCurrentFolder.Checked = True
                                     dlg.cmdSaveMappedFolders.PerformClick()
                                     dlg.cbCurrentFolder.Checked = False
