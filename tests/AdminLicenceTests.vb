@@ -84,9 +84,7 @@ Public Class AdminLicenceTests
         Dim net As String = Directory.CreateDirectory(Path.Combine(data, "net")).FullName
         Dim settings As String = Path.Combine(data, "WelsaLioSettings.xml")
         File.WriteAllText(settings, File.ReadAllText(settings).Replace("<AdminLockedFolders>False<", "<AdminLockedFolders>True<"))
-        Dim app As Outlook.Application = Nothing
-        StartAddIn(NewMailbox(), app)
-        SetLicence(CRegistration.LicenseTypeEnum.Pro)
+        Dim app As Outlook.Application = Started(CRegistration.LicenseTypeEnum.Pro)
         Dim favourites As String = Nothing
         OpenMainDialog(app, Sub(f)
                                 favourites = String.Join(",", CType(f, CdlgMain).lstFavourites.Items.Cast(Of DataRowView)().Select(Function(r) CStr(r("Name"))))

@@ -59,9 +59,7 @@ Public Class AutoBackupTests
     Public Sub TrialSavingTheDialogKeepsTheStoredFtpSettings()
         Dim data As String = NewDataFolder()
         StoreSettings(data, False, "", "", True, 2121)
-        Dim app As Outlook.Application = Nothing
-        StartAddIn(NewMailbox(), app)
-        SetLicence(CRegistration.LicenseTypeEnum.Trial)
+        Dim app As Outlook.Application = Started(CRegistration.LicenseTypeEnum.Trial)
         Dim opened As Boolean = False
         Dim answer As Action(Of Form) = Nothing
         answer = Sub(f)
