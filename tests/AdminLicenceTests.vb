@@ -3,7 +3,7 @@ Imports System.Net
 Imports System.Net.Sockets
 Imports System.Reflection
 
-''' <summary>J12 to J14 through the windows the add-in shows; the licence server refuses here.</summary>
+''' <summary>Administration, licence and proxy through the windows the add-in shows; the licence server refuses here.</summary>
 Public Class AdminLicenceTests
     <Fact>
     Public Sub AdminCreatesLoginCopiesSettingsToNetworkAndRetrievesThem()

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 
-''' <summary>J3 to J7: saving from the main dialog, driven through its controls.</summary>
+''' <summary>Saving from the main dialog, driven through its controls.</summary>
 Public Class SaveTests
 
     <Fact>
