@@ -22,7 +22,7 @@ Partial Public Class CdlgMain
             If cbCurrentFolder.Checked Then
                 ' Only image 3 counts as mapped, so a folder whose save path no longer exists
                 ' (image 4) is refused here. With no node selected this throws and is only logged.
-                If trvConfiguredFolders.SelectedNode.ImageIndex = 3 Then
+                If trvConfiguredFolders.SelectedNode.ImageIndex = ImageEnum.MailMapped Then
                     Connect.SaveSelectedConfiguredFolder(dsConfiguredFolders, Connect.appSettings.dsFormatFields, pubSaveOptions, cbUseDefaultAll.Checked, lblSelectedFolderID.Text)
                 Else
                     MsgBox("This folder is not mapped")
@@ -299,10 +299,10 @@ Partial Public Class CdlgMain
         Try
             SafeTracer("")
 
-            Dim clb As ComboBox = (CType(sender, ComboBox))
+            Dim cb As ComboBox = (CType(sender, ComboBox))
             ' The choice at index 3 turns save-as type off. This runs on every change, including
             ' ones made by code, while saving still needs focus.
-            If clb.SelectedIndex = 3 Then
+            If cb.SelectedIndex = 3 Then
                 cbMFSaveAsType.Enabled = False
             Else
                 cbMFSaveAsType.Enabled = True
@@ -395,8 +395,8 @@ Partial Public Class CdlgMain
             SafeTracer("oFolders count - " & objFolders.Count)
 
             objNewNode = trvConfiguredFolders.Nodes.Add(strMailboxName)
-            objNewNode.ImageIndex = 1
-            objNewNode.SelectedImageIndex = 1
+            objNewNode.ImageIndex = ImageEnum.Mailbox
+            objNewNode.SelectedImageIndex = ImageEnum.Mailbox
             SafeTracer("root.tag - " & rootFolderID)
             SafeTracer("root folder - " & strMailboxName)
             objNewNode.Tag = rootFolderID & "," & strMailboxName
@@ -452,8 +452,8 @@ Partial Public Class CdlgMain
             SafeTracer("oFolders count - " & objFolders.Count)
 
             objNewNode = trvConfiguredFolders.Nodes.Add("Outlook Mail Folders")
-            objNewNode.ImageIndex = 1
-            objNewNode.SelectedImageIndex = 1
+            objNewNode.ImageIndex = ImageEnum.Mailbox
+            objNewNode.SelectedImageIndex = ImageEnum.Mailbox
             SafeTracer("root.tag - " & rootFolderID)
             SafeTracer("root folder - " & strMailboxName)
             objNewNode.Tag = rootFolderID & "," & strMailboxName
@@ -464,8 +464,8 @@ Partial Public Class CdlgMain
                 SafeTracer("Folder: " & objFolder.FolderPath)
                 objChildNode = objNewNode.Nodes.Add(objFolder.Name)
 
-                objChildNode.ImageIndex = 1
-                objChildNode.SelectedImageIndex = 1
+                objChildNode.ImageIndex = ImageEnum.Mailbox
+                objChildNode.SelectedImageIndex = ImageEnum.Mailbox
 
                 blnNodeCheck = AddChildren(objChildNode, objFolder.Folders)
 
@@ -503,8 +503,8 @@ Partial Public Class CdlgMain
                 trvConfiguredFolders.Nodes.Clear()
                 Dim objNewNode As TreeNode = trvConfiguredFolders.Nodes.Add(strMailboxName)
 
-                objNewNode.ImageIndex = 0
-                objNewNode.SelectedImageIndex = 0
+                objNewNode.ImageIndex = ImageEnum.Server
+                objNewNode.SelectedImageIndex = ImageEnum.Server
 
                 ' "None" in place of an EntryID marks the root, which is not a folder.
                 objNewNode.Tag = "None" & "," & strMailboxName
@@ -539,7 +539,7 @@ Partial Public Class CdlgMain
         Dim folderID, folderName, strSaveConfiguredFolder As String
         Dim newNode As TreeNode
         Dim oFolder As Outlook.MAPIFolder
-        Dim intConfiguredFolders As DataRow() = Nothing
+        Dim rowsConfiguredFolder As DataRow() = Nothing
         ' Starts True on each call, as in AddChildren.
         Dim blnNodeCheck As Boolean = True
 
@@ -561,11 +561,11 @@ Partial Public Class CdlgMain
 
                     If dsConfiguredFolders.Tables.Count > 0 Then
 
-                        intConfiguredFolders = dsConfiguredFolders.Tables(0).Select("FolderID = '" & folderID & "'")
+                        rowsConfiguredFolder = dsConfiguredFolders.Tables(0).Select("FolderID = '" & folderID & "'")
 
-                        If intConfiguredFolders.Length > 0 Then
+                        If rowsConfiguredFolder.Length > 0 Then
 
-                            strSaveConfiguredFolder = intConfiguredFolders(0)("ConfiguredPath").ToString
+                            strSaveConfiguredFolder = rowsConfiguredFolder(0)("ConfiguredPath").ToString
                             UpdateConfiguredFolders(oFolder.EntryID)
                         Else
                             strSaveConfiguredFolder = ""
@@ -583,15 +583,15 @@ Partial Public Class CdlgMain
                     ' For strings, > "" is True for any non-empty path.
                     If strSaveConfiguredFolder > "" Then
                         If Not System.IO.Directory.Exists(strSaveConfiguredFolder) Then
-                            newNode.ImageIndex = 4
-                            newNode.SelectedImageIndex = 4
+                            newNode.ImageIndex = ImageEnum.MailWarning
+                            newNode.SelectedImageIndex = ImageEnum.MailWarning
                         Else
-                            newNode.ImageIndex = 3
-                            newNode.SelectedImageIndex = 3
+                            newNode.ImageIndex = ImageEnum.MailMapped
+                            newNode.SelectedImageIndex = ImageEnum.MailMapped
                         End If
                     Else
-                        newNode.ImageIndex = 2
-                        newNode.SelectedImageIndex = 2
+                        newNode.ImageIndex = ImageEnum.MailNotMapped
+                        newNode.SelectedImageIndex = ImageEnum.MailNotMapped
                     End If
 
                     blnNodeCheck = blnNodeCheck And AddChildren(newNode, oFolder.Folders)
@@ -609,7 +609,7 @@ Partial Public Class CdlgMain
         Dim folderID, folderName, strSaveConfiguredFolder As String
         Dim newNode As TreeNode
         Dim oFolder As Outlook.MAPIFolder
-        Dim intConfiguredFolders As DataRow() = Nothing
+        Dim rowsConfiguredFolder As DataRow() = Nothing
         Dim blnAddFolder As Boolean
         ' Starts True on each call, so a warning once given is not repeated after the file is
         ' mended. Each result is ANDed with the subtree's.
@@ -646,11 +646,11 @@ Partial Public Class CdlgMain
                             ' added, unmapped, and the corrupt warning is raised.
                             If dsConfiguredFolders.Tables.Count > 0 Then
 
-                                intConfiguredFolders = dsConfiguredFolders.Tables(0).Select("FolderID = '" & folderID & "'")
+                                rowsConfiguredFolder = dsConfiguredFolders.Tables(0).Select("FolderID = '" & folderID & "'")
 
-                                If intConfiguredFolders.Length > 0 Then
+                                If rowsConfiguredFolder.Length > 0 Then
 
-                                    strSaveConfiguredFolder = intConfiguredFolders(0)("ConfiguredPath").ToString
+                                    strSaveConfiguredFolder = rowsConfiguredFolder(0)("ConfiguredPath").ToString
                                     UpdateConfiguredFolders(oFolder.EntryID)
                                 Else
                                     strSaveConfiguredFolder = ""
@@ -668,22 +668,22 @@ Partial Public Class CdlgMain
                             ' Stores sit directly under the NameSpace and get image 1 whatever their
                             ' mapping.
                             If TypeOf oFolder.Parent Is Outlook.NameSpace Then
-                                newNode.ImageIndex = 1
-                                newNode.SelectedImageIndex = 1
+                                newNode.ImageIndex = ImageEnum.Mailbox
+                                newNode.SelectedImageIndex = ImageEnum.Mailbox
                             Else
                                 ' Image 2 means unmapped, 3 mapped with an existing directory, 4
                                 ' mapped but the directory is missing. Other handlers rely on 3.
                                 If strSaveConfiguredFolder > "" Then
                                     If Not IO.Directory.Exists(strSaveConfiguredFolder) Then
-                                        newNode.ImageIndex = 4
-                                        newNode.SelectedImageIndex = 4
+                                        newNode.ImageIndex = ImageEnum.MailWarning
+                                        newNode.SelectedImageIndex = ImageEnum.MailWarning
                                     Else
-                                        newNode.ImageIndex = 3
-                                        newNode.SelectedImageIndex = 3
+                                        newNode.ImageIndex = ImageEnum.MailMapped
+                                        newNode.SelectedImageIndex = ImageEnum.MailMapped
                                     End If
                                 Else
-                                    newNode.ImageIndex = 2
-                                    newNode.SelectedImageIndex = 2
+                                    newNode.ImageIndex = ImageEnum.MailNotMapped
+                                    newNode.SelectedImageIndex = ImageEnum.MailNotMapped
                                 End If
                             End If
                             blnNodeCheck = blnNodeCheck And AddChildren(newNode, oFolder.Folders)

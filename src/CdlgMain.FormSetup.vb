@@ -2,7 +2,7 @@
 
 Imports System.IO
 Imports System.Timers
-Imports EDM = Microsoft.Office.Interop.Outlook
+Imports Outlook = Microsoft.Office.Interop.Outlook
 
 #End Region
 
@@ -344,8 +344,7 @@ Partial Public Class CdlgMain
             toolTip.ReshowDelay = 200
             toolTip.ShowAlways = True
         Catch ex As Exception
-            Dim tooltipDetail As String = ex.Message & " Toopltip: " & strTip
-            SafeTracerEx(tooltipDetail)
+            SafeTracerEx(ex.Message & " Toopltip: " & strTip)
         End Try
     End Sub
 
@@ -368,20 +367,20 @@ Partial Public Class CdlgMain
         End If
     End Sub
 
-    Public Shared Function GetSaveAsType(ByVal cbType As ComboBox) As EDM.OlSaveAsType
+    Public Shared Function GetSaveAsType(ByVal cbType As ComboBox) As Outlook.OlSaveAsType
         Try
             ' Any selection other than ".msg" maps to text. With no selection, SelectedItem is
             ' Nothing, the call throws, and MSG is returned. GetSaveAsExt follows the same rules
             ' so the type and extension stay paired.
             If (cbType.SelectedItem.Equals(".msg")) Then
-                Return EDM.OlSaveAsType.olMSG
+                Return Outlook.OlSaveAsType.olMSG
             Else
-                Return EDM.OlSaveAsType.olTXT
+                Return Outlook.OlSaveAsType.olTXT
             End If
 
         Catch ex As Exception
             SafeTracerEx(ex.Message)
-            Return EDM.OlSaveAsType.olMSG
+            Return Outlook.OlSaveAsType.olMSG
         End Try
 
     End Function

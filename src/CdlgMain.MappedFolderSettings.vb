@@ -306,7 +306,7 @@ Partial Public Class CdlgMain
         'Populates the message format controls from the XML file
         Dim rowsField() As DataRow
         Dim rowsStatus() As DataRow
-        Dim rowsConfiges() As DataRow
+        Dim rowsConfiguredFolder() As DataRow
         Dim strpath As String = ""
         Dim blnHasAttachField As Boolean
         Dim fldChecked As Boolean
@@ -315,35 +315,35 @@ Partial Public Class CdlgMain
         Try
             SafeTracer("EntryId = " + strEntryId)
 
-            rowsConfiges = dsConfiguredFolders.Tables(0).Select("FolderID = '" + strEntryId + "'")
-            If rowsConfiges.Length > 0 Then
+            rowsConfiguredFolder = dsConfiguredFolders.Tables(0).Select("FolderID = '" + strEntryId + "'")
+            If rowsConfiguredFolder.Length > 0 Then
                 ' GetFolderFromID is only used for the trace, but if it throws, for example for a
                 ' folder no longer in the profile, nothing below runs and the function returns "".
                 SafeTracer("FolderPath = " + Connect.objNS.GetFolderFromID(strEntryId).FolderPath)
                 ' CBool throws on DBNull, so UpdateConfiguredFolders must have filled the newer
                 ' columns for this folder first; otherwise the error is logged and every control
                 ' below keeps its earlier value.
-                cbUseDefaultOptions.Checked = CBool(rowsConfiges(0).Item("UseDefaultOptions"))
-                strpath = rowsConfiges(0).Item("ConfiguredPath").ToString
+                cbUseDefaultOptions.Checked = CBool(rowsConfiguredFolder(0).Item("UseDefaultOptions"))
+                strpath = rowsConfiguredFolder(0).Item("ConfiguredPath").ToString
 
-                cboMFDelimiter.Text = rowsConfiges(0).Item("FileFormatDelimiter").ToString
-                cboMFDateFormat.Text = rowsConfiges(0).Item("FileFormatDateFormat").ToString
-                txtMFDefaultUserText.Text = rowsConfiges(0).Item("FileFormatUserText").ToString
+                cboMFDelimiter.Text = rowsConfiguredFolder(0).Item("FileFormatDelimiter").ToString
+                cboMFDateFormat.Text = rowsConfiguredFolder(0).Item("FileFormatDateFormat").ToString
+                txtMFDefaultUserText.Text = rowsConfiguredFolder(0).Item("FileFormatUserText").ToString
 
-                radMFTruncateAlways.Checked = CBool(rowsConfiges(0).Item("TruncateAlways"))
-                radMFTruncateNever.Checked = CBool(rowsConfiges(0).Item("TruncateNever"))
-                radMFTruncateAsk.Checked = CBool(rowsConfiges(0).Item("TruncateAsk"))
+                radMFTruncateAlways.Checked = CBool(rowsConfiguredFolder(0).Item("TruncateAlways"))
+                radMFTruncateNever.Checked = CBool(rowsConfiguredFolder(0).Item("TruncateNever"))
+                radMFTruncateAsk.Checked = CBool(rowsConfiguredFolder(0).Item("TruncateAsk"))
 
-                radMFOverwriteAlways.Checked = CBool(rowsConfiges(0).Item("OverwriteAlways"))
-                radMFOverwriteNever.Checked = CBool(rowsConfiges(0).Item("OverwriteNever"))
-                radMFOverwriteAsk.Checked = CBool(rowsConfiges(0).Item("OverwriteAsk"))
-                radMFOverwriteSaveCopy.Checked = CBool(rowsConfiges(0).Item("SaveAllCopy"))
+                radMFOverwriteAlways.Checked = CBool(rowsConfiguredFolder(0).Item("OverwriteAlways"))
+                radMFOverwriteNever.Checked = CBool(rowsConfiguredFolder(0).Item("OverwriteNever"))
+                radMFOverwriteAsk.Checked = CBool(rowsConfiguredFolder(0).Item("OverwriteAsk"))
+                radMFOverwriteSaveCopy.Checked = CBool(rowsConfiguredFolder(0).Item("SaveAllCopy"))
 
-                chkMFDeleteMail.Checked = CBool(rowsConfiges(0).Item("DeleteMail"))
-                cbMFSaveAsType.SelectedIndex = CInt(rowsConfiges(0).Item("SaveAsType"))
-                cbMFSaveAttachments.SelectedIndex = CInt(rowsConfiges(0).Item("SaveAttachments"))
+                chkMFDeleteMail.Checked = CBool(rowsConfiguredFolder(0).Item("DeleteMail"))
+                cbMFSaveAsType.SelectedIndex = CInt(rowsConfiguredFolder(0).Item("SaveAsType"))
+                cbMFSaveAttachments.SelectedIndex = CInt(rowsConfiguredFolder(0).Item("SaveAttachments"))
 
-                rowsField = rowsConfiges(0).GetChildRows("ConfiguredFolder_Fields")
+                rowsField = rowsConfiguredFolder(0).GetChildRows("ConfiguredFolder_Fields")
 
                 lstMFFileOptions.Items.Clear()
                 blnHasAttachField = False
@@ -376,7 +376,7 @@ Partial Public Class CdlgMain
                     ' Files saved before this field existed lack it. It is appended last and
                     ' checked, and the file is written at once.
                     If Not blnHasAttachField Then
-                        AddMFField("Attachment Filename", True, rowsConfiges(0))
+                        AddMFField("Attachment Filename", True, rowsConfiguredFolder(0))
                     End If
                 End If
             Else
@@ -539,7 +539,7 @@ Partial Public Class CdlgMain
                 SafeTracer("Stopping SetSavePathTimer")
                 SetSavePathTimer.Stop()
                 ' Stopping also resets the button image to index 0.
-                cmdSetSavePath.ImageIndex = 0
+                cmdSetSavePath.ImageIndex = ImageIndexEnum.SetSavePath
             End If
         Catch exp As System.Exception
             SafeTracerEx(exp.Message)
@@ -555,11 +555,11 @@ Partial Public Class CdlgMain
         Try
             SafeTracer("")
 
-            Dim ns As Outlook.NameSpace = CType(objApplication.GetNamespace("MAPI"), Outlook.NameSpace)
+            Dim ns As Outlook.NameSpace = objApplication.GetNamespace("MAPI")
             ' Every store in the profile is walked, and each store root is passed to
             ' ListMailFolders.
             For Each objFolder As MAPIFolder In ns.Folders
-                ListMailFolders(CType(objFolder, MAPIFolder))
+                ListMailFolders(objFolder)
             Next
             Select Case pubRegData.mLicenceType.value
                 Case CRegistration.LicenseTypeEnum.Pro, CRegistration.LicenseTypeEnum.Remote
@@ -580,8 +580,8 @@ Partial Public Class CdlgMain
     Private Sub ListMailFolders(ByVal objFolder As MAPIFolder)
         Dim j As Integer
         Dim cFolder As String = ""
-        Dim x As String
-        Dim rowsConfiges() As DataRow
+        Dim strMappedPath As String
+        Dim rowsConfiguredFolder() As DataRow
         Try
             SafeTracer("")
 
@@ -589,19 +589,19 @@ Partial Public Class CdlgMain
                 ' Only mail and post folders are checked, and only their subfolders are walked.
                 ' Other folder trees are skipped whole.
                 If objFolder.DefaultItemType = OlItemType.olMailItem Or objFolder.DefaultItemType = OlItemType.olPostItem Then
-                    x = readINI(objFolder.EntryID, "folders")
+                    strMappedPath = readINI(objFolder.EntryID, "folders")
                     ' An empty value means no older mapping exists for this folder.
-                    If x.Length > 0 Then
-                        rowsConfiges = dsConfiguredFolders.Tables(0).Select("FolderID = '" + objFolder.EntryID + "'")
+                    If strMappedPath.Length > 0 Then
+                        rowsConfiguredFolder = dsConfiguredFolders.Tables(0).Select("FolderID = '" + objFolder.EntryID + "'")
                         ' Folders already configured are skipped, so running the import again adds
                         ' no duplicates.
-                        If rowsConfiges.Length <= 0 Then
-                            AddToConfiguredFolders(objFolder.EntryID, objFolder.Name, x)
+                        If rowsConfiguredFolder.Length <= 0 Then
+                            AddToConfiguredFolders(objFolder.EntryID, objFolder.Name, strMappedPath)
                         End If
                     End If
                     ' Outlook folder collections are 1-based.
                     For j = 1 To objFolder.Folders.Count
-                        ListMailFolders(CType(objFolder.Folders.Item(j), MAPIFolder))
+                        ListMailFolders(objFolder.Folders.Item(j))
                     Next
                 End If
 

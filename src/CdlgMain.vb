@@ -6,9 +6,6 @@ Imports System.ComponentModel.Design
 Imports Outlook = Microsoft.Office.Interop.Outlook
 Imports Microsoft.Office.Interop.Outlook
 Imports System.IO
-Imports WelsaLio.gWelsaLioFxns
-Imports WelsaLio.gSharedConstants
-Imports WelsaLio.frmImportV4
 Imports ExpTreeLib
 <Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public Class CdlgMain

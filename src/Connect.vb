@@ -55,10 +55,10 @@ Public Class Connect
         End With
     End Sub
 
-    Private Sub AddButton(ByVal MyButton As CommandBarButton)
+    Private Sub AddButton(ByVal commandButton As CommandBarButton)
         Try
             'Preset toolbar button settings.
-            With MyButton
+            With commandButton
                 .FaceId = 3
                 .Caption = "WelsaLio " & CRegistration.GetLicenseTypeString(pubRegData.mLicenceType.value)
                 .Style = MsoButtonStyle.msoButtonIconAndCaption
@@ -210,7 +210,7 @@ Public Class Connect
 
         ' Mode 0 is host shutdown, which has already raised OnBeginShutdown. Any other mode,
         ' such as the user unloading the add-in, needs the button removed here.
-        If RemoveMode <> 0 Then
+        If RemoveMode <> Extensibility.ext_DisconnectMode.ext_dm_HostShutdown Then
             OnBeginShutdown(custom)
         End If
 
@@ -233,7 +233,7 @@ Public Class Connect
 
             ' connectMode 1 is a load at host startup, when the host raises OnStartupComplete
             ' itself. A load at any other time does not raise it, so it is called here.
-            If connectMode <> 1 Then
+            If connectMode <> Extensibility.ext_ConnectMode.ext_cm_Startup Then
                 OnStartupComplete(custom)
             End If
 
@@ -446,10 +446,10 @@ Public Class Connect
         Dim frmProgress As New FrmProgress
         Dim i As Integer
         Dim messageSaveResult As SaveMessageEnum
-        Dim defaultFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
+        Dim deletedItemsFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
         Dim counter As Integer = 0
 
-        defaultFolder = objNS.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDeletedItems)
+        deletedItemsFolder = objNS.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDeletedItems)
         frmProgress.lblOutlookFolder.Text = "Selected Messages"
         frmProgress.barProgress.Maximum = listIndex
 
@@ -472,12 +472,12 @@ Public Class Connect
 
                 Select Case saveOptions.saveAttachments
                     Case SaveAttachmentsEnum.Together
-                        messageSaveResult = SaveMessage(msgList(i), strPath, fileNameFormat, defaultFolder, saveOptions, messageStats)
+                        messageSaveResult = SaveMessage(msgList(i), strPath, fileNameFormat, deletedItemsFolder, saveOptions, messageStats)
                     Case SaveAttachmentsEnum.Separate
-                        messageSaveResult = SaveMessage(msgList(i), strPath, fileNameFormat, defaultFolder, saveOptions, messageStats)
+                        messageSaveResult = SaveMessage(msgList(i), strPath, fileNameFormat, deletedItemsFolder, saveOptions, messageStats)
                         messageSaveResult = SaveAttachments(msgList(i), strPath, fileNameFormat, messageStats)
                     Case SaveAttachmentsEnum.Message
-                        messageSaveResult = SaveMessage(msgList(i), strPath, fileNameFormat, defaultFolder, saveOptions, messageStats)
+                        messageSaveResult = SaveMessage(msgList(i), strPath, fileNameFormat, deletedItemsFolder, saveOptions, messageStats)
                     Case SaveAttachmentsEnum.Attachments
                         messageSaveResult = SaveAttachments(msgList(i), strPath, fileNameFormat, messageStats)
                 End Select
@@ -523,10 +523,10 @@ Public Class Connect
         Dim messageSaveResult As SaveMessageEnum
         Dim frmProgress As New FrmProgress
         Dim i As Integer
-        Dim defaultFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
+        Dim deletedItemsFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
         Dim msg As MailItem
 
-        defaultFolder = objNS.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDeletedItems)
+        deletedItemsFolder = objNS.GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDeletedItems)
         Try
             SafeTracer("")
             frmProgress.lblOutlookFolder.Text = CleanFolderOrFilename(objMyFolder.Name.ToString)
@@ -554,12 +554,12 @@ Public Class Connect
 
                     Select Case saveOptions.saveAttachments
                         Case SaveAttachmentsEnum.Together
-                            messageSaveResult = SaveMessage(msg, strPath, fileNameFormat, defaultFolder, saveOptions, messageStats)
+                            messageSaveResult = SaveMessage(msg, strPath, fileNameFormat, deletedItemsFolder, saveOptions, messageStats)
                         Case SaveAttachmentsEnum.Separate
-                            messageSaveResult = SaveMessage(msg, strPath, fileNameFormat, defaultFolder, saveOptions, messageStats)
+                            messageSaveResult = SaveMessage(msg, strPath, fileNameFormat, deletedItemsFolder, saveOptions, messageStats)
                             messageSaveResult = SaveAttachments(msg, strPath, fileNameFormat, messageStats)
                         Case SaveAttachmentsEnum.Message
-                            messageSaveResult = SaveMessage(msg, strPath, fileNameFormat, defaultFolder, saveOptions, messageStats)
+                            messageSaveResult = SaveMessage(msg, strPath, fileNameFormat, deletedItemsFolder, saveOptions, messageStats)
                         Case SaveAttachmentsEnum.Attachments
                             messageSaveResult = SaveAttachments(msg, strPath, fileNameFormat, messageStats)
                     End Select
@@ -725,7 +725,7 @@ Public Class Connect
             ByVal saveOptions As SaveOptions, ByVal blnIncSubfolders As Boolean)
         Dim blnFolderDepth As Boolean
         Dim messageSaveResult As SaveMessageEnum
-        Dim UiLastIndex, UiCounter As Integer
+        Dim UiLastIndex, lastSeparatorPos As Integer
         Dim messageStats As MessageStats
         Dim foldersToProcess As String
         Dim objMyFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
@@ -736,7 +736,7 @@ Public Class Connect
             SafeTracer("")
             'init vars
             UiLastIndex = 0
-            UiCounter = 0
+            lastSeparatorPos = 0
             messageStats = New MessageStats
             foldersToProcess = ""
 
@@ -805,17 +805,17 @@ Public Class Connect
                                     ' Drops the last path segment so the disk path follows
                                     ' objMyFolder upward: "C:\Out\Inbox\Sub" becomes
                                     ' "C:\Out\Inbox".
-                                    UiCounter = InStrRev(uiNextFolderPath, "\")
-                                    uiNextFolderPath = Microsoft.VisualBasic.Left(uiNextFolderPath, UiCounter - 1)
+                                    lastSeparatorPos = InStrRev(uiNextFolderPath, "\")
+                                    uiNextFolderPath = Microsoft.VisualBasic.Left(uiNextFolderPath, lastSeparatorPos - 1)
                                 Else
                                     ' Otherwise the last index goes up by one and the walk
                                     ' moves to that sibling. The disk path swaps its last
                                     ' segment for the sibling's name.
                                     foldersToProcess = Microsoft.VisualBasic.Left(foldersToProcess, Len(foldersToProcess) - 1) & Microsoft.VisualBasic.Chr(Microsoft.VisualBasic.Asc(Microsoft.VisualBasic.Right(foldersToProcess, 1)) + 1)
                                     objMyFolder = objMyFolder.Parent.Folders(Microsoft.VisualBasic.Asc(Microsoft.VisualBasic.Right(foldersToProcess, 1)))
-                                    UiCounter = InStrRev(uiNextFolderPath, "\")
+                                    lastSeparatorPos = InStrRev(uiNextFolderPath, "\")
 
-                                    uiNextFolderPath = Microsoft.VisualBasic.Left(uiNextFolderPath, UiCounter - 1)
+                                    uiNextFolderPath = Microsoft.VisualBasic.Left(uiNextFolderPath, lastSeparatorPos - 1)
                                     uiFileLocation = uiNextFolderPath & "\" & CleanFolderOrFilename(objMyFolder.Name.ToString)
 
                                     System.IO.Directory.CreateDirectory(uiFileLocation)
@@ -882,7 +882,7 @@ Public Class Connect
         Dim outlookFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
         Dim outlookItems As Microsoft.Office.Interop.Outlook.Items
         Dim arrErrorLog As New Collections.ArrayList
-        Dim msgForm As MsgBoxResult
+        Dim deleteAnswer As MsgBoxResult
         Dim strEntryID As String
         UiFieldSize = 0
         UiLastIndex = 0
@@ -1004,8 +1004,8 @@ Public Class Connect
             ' The question is asked once for all failed mappings, after the stats are shown.
             If strErrorFolders.Length > 0 Then
                 strErrorFolders = strErrorFolders & vbCrLf & "Do you want to delete these mappings"
-                msgForm = MsgBox(strErrorFolders, MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Mapped folders do not exist")
-                If msgForm = MsgBoxResult.Yes Then
+                deleteAnswer = MsgBox(strErrorFolders, MsgBoxStyle.Question + MsgBoxStyle.YesNo, "Mapped folders do not exist")
+                If deleteAnswer = MsgBoxResult.Yes Then
                     For Each strEntryID In arrErrorLog
                         FolderEntryID = strEntryID.ToString
                         If FolderEntryID > "" Then
@@ -1315,7 +1315,7 @@ Public Class Connect
                         Do While System.IO.File.Exists(copyPath & saveOptions.GetFileExtention)
                             If count_i > 999 Then Throw New System.ApplicationException
                             count_i += 1
-                            copyText = CStr("(" & count_i & ")")
+                            copyText = "(" & count_i & ")"
                             copyPath = strFileName & copyText
 
                             ' When the copy's path plus extension would exceed 240 characters,
@@ -1435,7 +1435,7 @@ saveFailed:
     ''' Deleted Items, where Outlook places a deleted folder.
     ''' </summary>
     Private Shared Sub DeleteTempFolder(ByVal objCopyFolder As Microsoft.Office.Interop.Outlook.MAPIFolder)
-        Dim objDefaultFolder, objMyParent As Microsoft.Office.Interop.Outlook.MAPIFolder
+        Dim objDeletedItemsFolder, objSubfolder As Microsoft.Office.Interop.Outlook.MAPIFolder
 
         Dim objMessage As MailItem
         Dim count_i As Integer
@@ -1450,13 +1450,13 @@ saveFailed:
         objCopyFolder.Delete()
         objCopyFolder = Nothing
 
-        objDefaultFolder = objApplication.GetNamespace("mapi").GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDeletedItems)
+        objDeletedItemsFolder = objApplication.GetNamespace("mapi").GetDefaultFolder(Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderDeletedItems)
 
         ' Counts down so that removing a folder does not shift the ones still to check.
-        For count_i = objDefaultFolder.Folders.Count To 1 Step -1
-            objMyParent = objDefaultFolder.Folders.Item(count_i)
-            If objMyParent.Name = "WELSALIO TEMP" Then
-                objDefaultFolder.Folders.Remove(count_i)
+        For count_i = objDeletedItemsFolder.Folders.Count To 1 Step -1
+            objSubfolder = objDeletedItemsFolder.Folders.Item(count_i)
+            If objSubfolder.Name = "WELSALIO TEMP" Then
+                objDeletedItemsFolder.Folders.Remove(count_i)
             End If
         Next
     End Sub
@@ -1466,14 +1466,14 @@ saveFailed:
     ''' and the attachment's own name, never overwriting an existing file. Any exception stops
     ''' the remaining attachments and returns Fail. Cancel is never returned.
     ''' </summary>
-    Private Shared Function SaveAttachments(ByVal oSelection As MailItem, ByVal strPath As String, ByVal fileNameFormat As FileNameFormat, ByRef messageStats As MessageStats) As SaveMessageEnum
+    Private Shared Function SaveAttachments(ByVal objMessage As MailItem, ByVal strPath As String, ByVal fileNameFormat As FileNameFormat, ByRef messageStats As MessageStats) As SaveMessageEnum
         Dim attachmentName, attachmentFullName, attachmentExtention As String
         Dim count_j, count_k As Integer
         Dim colAttachments As Microsoft.Office.Interop.Outlook.Attachments
 
         Try
             SafeTracer("")
-            colAttachments = DirectCast(oSelection.Attachments, Microsoft.Office.Interop.Outlook.Attachments)
+            colAttachments = objMessage.Attachments
 
             'loop through attachments
             For count_k = 1 To colAttachments.Count
@@ -1483,7 +1483,7 @@ saveFailed:
                 attachmentExtention = If(InStrRev(attachmentFullName, ".") > 0, Microsoft.VisualBasic.Mid(attachmentFullName, InStrRev(attachmentFullName, ".")), "") '....get extension of attachment
                 attachmentFullName = Microsoft.VisualBasic.Left(attachmentFullName, Len(attachmentFullName) - Len(attachmentExtention)) '....get the filename without the extension
 
-                attachmentName = CreateFilename(oSelection, fileNameFormat, attachmentFullName)
+                attachmentName = CreateFilename(objMessage, fileNameFormat, attachmentFullName)
 
                 ' Attachments whose name is empty or only an extension are skipped.
                 If attachmentFullName <> "" Then '....if the attachment file is not null

@@ -10,9 +10,9 @@ Public Class FileNameFormat
     ''' order, which sets their order in the name.
     ''' </summary>
     Public Sub SetupFileNameFormat(ByVal dsFormatFields As DataSet, ByVal dsProgramSettings As DataSet)
-        Dim itm As String
+        Dim fieldName As String
         Dim include As Boolean
-        Dim c As Integer = 0
+        Dim fieldCount As Integer = 0
 
         ' There is no Try here, so a DBNull setting makes CStr throw to the caller.
         delimiter = CStr(dsProgramSettings.Tables(0).Rows(0).Item("FileFormatDelimiter"))
@@ -21,14 +21,14 @@ Public Class FileNameFormat
         fields = New MsgGlobals.FilenameFormatFieldsEnum() {}
         If dsFormatFields.Tables(0).Rows.Count > 0 Then
             For tCount As Integer = 0 To dsFormatFields.Tables(0).Rows.Count - 1
-                itm = CStr(dsFormatFields.Tables(0).Rows(tCount).Item(0))
+                fieldName = CStr(dsFormatFields.Tables(0).Rows(tCount).Item(0))
                 include = CBool(dsFormatFields.Tables(0).Rows(tCount).Item(1))
                 If include Then
                     ' The array grows by one per included field; if no row is included, fields
                     ' stays empty.
-                    ReDim Preserve fields(c)
-                    fields(c) = modFunctions.GetFileFormatEnum(itm)
-                    c = c + 1
+                    ReDim Preserve fields(fieldCount)
+                    fields(fieldCount) = modFunctions.GetFileFormatEnum(fieldName)
+                    fieldCount = fieldCount + 1
                 End If
             Next tCount
         End If

@@ -105,14 +105,14 @@ Public Class MsgGlobals
     ''' InstallPath is assigned first, so it can be set even when building ConfigPath fails later.
     ''' </summary>
     Public Shared Sub SetAppPath()
-        Dim CSIDL_PERSONAL As String = ""
+        Dim appDataPath As String = ""
         Try
             InstallPath = My.Application.Info.DirectoryPath
-            CSIDL_PERSONAL = My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData.ToString
+            appDataPath = My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData.ToString
             ' Keeps everything before the first "Microsoft" in the app data path, e.g.
             ' "C:\Data\Microsoft\App" gives "C:\Data\". If "Microsoft" is absent, InStr returns 0
             ' and Left$ gets -1, which throws into the Catch.
-            ConfigPath = Microsoft.VisualBasic.Left$(CSIDL_PERSONAL, InStr(CSIDL_PERSONAL, "Microsoft", CompareMethod.Binary) - 1)
+            ConfigPath = Microsoft.VisualBasic.Left$(appDataPath, InStr(appDataPath, "Microsoft", CompareMethod.Binary) - 1)
             ' No separator is added here, so the kept prefix must already end with one.
             ConfigPath = ConfigPath & "Contoso Apps\WelsaLio"
             MyDataPath = ConfigPath
@@ -120,8 +120,8 @@ Public Class MsgGlobals
         Catch ex As Exception
             ' Any failure only shows a message box, and ConfigPath and MyDataPath may be left
             ' unset.
-            If CSIDL_PERSONAL Is Nothing Then CSIDL_PERSONAL = ""
-            MsgBox("SetAppPath failed: " & CSIDL_PERSONAL)
+            If appDataPath Is Nothing Then appDataPath = ""
+            MsgBox("SetAppPath failed: " & appDataPath)
         End Try
     End Sub
 

@@ -155,7 +155,7 @@ Public Class OLMailItem
         Dim intPathLength As Integer
         Dim i As Integer = 0
         Dim c As Integer = 0
-        Dim blnSaveAttachmentsLocally As Boolean = False
+        Dim blnShortenName As Boolean = False
         Dim blnCopyFile As Boolean = False
         Dim blnCopy As Boolean = False
         Dim result As MsgGlobals.SaveMessageEnum = SaveMessageEnum.Fail
@@ -199,7 +199,7 @@ Public Class OLMailItem
                         Select Case response
 
                             Case Windows.Forms.DialogResult.Yes
-                                blnSaveAttachmentsLocally = True
+                                blnShortenName = True
                                 ' User chose YES to truncate filename(s).
                                 If frmTruncate.chkApplyAll.Checked Then
                                     ' Apply to all - User chose YES for ALL to truncate filenames.
@@ -207,7 +207,7 @@ Public Class OLMailItem
                                 End If 'blnApplyAll = True
 
                             Case Windows.Forms.DialogResult.No
-                                blnSaveAttachmentsLocally = False
+                                blnShortenName = False
                                 ' User chose NO to truncate filename(s).
                                 If frmTruncate.chkApplyAll.Checked Then
                                     ' Apply to all - User chose NO for ALL to truncate filenames.
@@ -224,7 +224,7 @@ Public Class OLMailItem
                     Else
                         ' A stored "always truncate" choice truncates without asking and still
                         ' counts the file as truncated.
-                        blnSaveAttachmentsLocally = True
+                        blnShortenName = True
                     End If 'blnTruncateAlways = False
                 Else
 
@@ -236,14 +236,14 @@ Public Class OLMailItem
             Else
 
                 blnTruncate = False
-                blnSaveAttachmentsLocally = False
+                blnShortenName = False
 
             End If 'intPathLength > 250
 
             ' This flag is what triggers truncation. In the gate below, a No answer or a stored
             ' "never truncate" leaves blnTruncate True and this flag False. The save is then
             ' skipped and counted in intFilesNotSaved.
-            If blnSaveAttachmentsLocally Then
+            If blnShortenName Then
 
                 ' Increment number of truncated filenames
                 messageStats.intFilesTruncated += 1
@@ -259,7 +259,7 @@ Public Class OLMailItem
             '  we can to try save the file.
             If blnTruncate = False _
                     Or saveOptions.blnTruncateAlways = True _
-                    Or (blnTruncate = True And blnSaveAttachmentsLocally = True) Then
+                    Or (blnTruncate = True And blnShortenName = True) Then
 
                 '' Check if file already exists
                 '' if True, ask what to do to duplicated files:
@@ -383,7 +383,7 @@ Public Class OLMailItem
 
                 End If ' System.IO.File.Exists(strFileName)
 
-            End If ' blnTruncate = False Or saveOptions.blnTruncateAlways = True Or (blnTruncate = True And blnSaveAttachmentsLocally = True)
+            End If ' blnTruncate = False Or saveOptions.blnTruncateAlways = True Or (blnTruncate = True And blnShortenName = True)
 
             ' In Together mode the attachments stay inside the message file. Every other mode
             ' saves a stripped copy instead.
@@ -597,7 +597,7 @@ Public Class OLMailItem
         ' attachment fields add neither text nor a delimiter.
         Dim strFileName As String = ""
         Dim strRecipientName As String = Nothing
-        Dim blnTool As Boolean = False
+        Dim blnFieldAdded As Boolean = False
         Dim i As Integer
 
         ' "Space" and "None" are stored as words and turned into the real delimiter here.
@@ -619,24 +619,24 @@ Public Class OLMailItem
 
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffDate
                         strFileName &= objMessage.SentOn.ToString(fileNameFormat.dateFormat)
-                        blnTool = True
+                        blnFieldAdded = True
 
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffTo
                         If Len(objMessage.To) > 0 Then
-                            If objMessage.To.ToString.Contains(";") Then
+                            If objMessage.To.Contains(";") Then
 
                                 ' Keeps only the text before the first ";". For To "A; B" it
                                 ' yields "A".
-                                strRecipientName = objMessage.To.ToString.Substring(0, objMessage.To.ToString.IndexOf(";"))
+                                strRecipientName = objMessage.To.Substring(0, objMessage.To.IndexOf(";"))
 
                             Else
 
-                                strRecipientName = objMessage.To.ToString
+                                strRecipientName = objMessage.To
 
                             End If
 
                             strFileName &= strRecipientName
-                            blnTool = True
+                            blnFieldAdded = True
                         End If
                         ' Recipients also counts Cc and Bcc. A message to "A; B" with one Cc gives
                         ' "A plus 2". When To is empty this suffix is added with no delimiter
@@ -648,32 +648,32 @@ Public Class OLMailItem
 
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffFrom
                         If Len(objMessage.SenderName) > 0 Then
-                            strFileName &= objMessage.SenderName.ToString
-                            blnTool = True
+                            strFileName &= objMessage.SenderName
+                            blnFieldAdded = True
                         End If
 
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffSubject
                         If Len(objMessage.Subject) > 0 Then
-                            strFileName &= objMessage.Subject.ToString
-                            blnTool = True
+                            strFileName &= objMessage.Subject
+                            blnFieldAdded = True
                         End If
 
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffUser
                         strFileName &= fileNameFormat.userText
-                        blnTool = True
+                        blnFieldAdded = True
 
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffAtt
                         If Not attFileName.Equals("") Then
                             strFileName &= attFileName
-                            blnTool = True
+                            blnFieldAdded = True
                         End If
 
                 End Select
 
                 ' The delimiter follows only a field that added text, so the last one is always
                 ' trailing.
-                If blnTool Then
-                    blnTool = False
+                If blnFieldAdded Then
+                    blnFieldAdded = False
                     strFileName &= fileNameFormat.delimiter
                 End If
 
@@ -777,7 +777,7 @@ Public Class OLReportItem
         Dim intPathLength As Integer
         Dim i As Int32 = 0
         Dim c As Int32 = 0
-        Dim blnSaveAttachmentsLocally As Boolean = False
+        Dim blnShortenName As Boolean = False
         Dim blnCopyFile As Boolean = False
         Dim blnCopy As Boolean = False
         Dim result As MsgGlobals.SaveMessageEnum = SaveMessageEnum.Fail
@@ -818,7 +818,7 @@ Public Class OLReportItem
                         Select Case response
 
                             Case Windows.Forms.DialogResult.Yes
-                                blnSaveAttachmentsLocally = True
+                                blnShortenName = True
                                 ' User chose YES to truncate filename(s).
                                 If frmTruncate.chkApplyAll.Checked Then
                                     ' Apply to all - User chose YES for ALL to truncate filenames.
@@ -826,7 +826,7 @@ Public Class OLReportItem
                                 End If 'blnApplyAll = True
 
                             Case Windows.Forms.DialogResult.No
-                                blnSaveAttachmentsLocally = False
+                                blnShortenName = False
                                 ' User chose NO to truncate filename(s).
                                 If frmTruncate.chkApplyAll.Checked Then
                                     ' Apply to all - User chose NO for ALL to truncate filenames.
@@ -840,7 +840,7 @@ Public Class OLReportItem
 
                         End Select
                     Else
-                        blnSaveAttachmentsLocally = True
+                        blnShortenName = True
                     End If 'blnTruncateAlways = False
                 Else
 
@@ -852,11 +852,11 @@ Public Class OLReportItem
             Else
 
                 blnTruncate = False
-                blnSaveAttachmentsLocally = False
+                blnShortenName = False
 
             End If 'intPathLength > 250
 
-            If blnSaveAttachmentsLocally Then
+            If blnShortenName Then
 
                 ' Increment number of truncated filenames
                 messageStats.intFilesTruncated += 1
@@ -872,7 +872,7 @@ Public Class OLReportItem
             '  we can to try save the file.
             If blnTruncate = False _
                     Or saveOptions.blnTruncateAlways = True _
-                    Or (blnTruncate = True And blnSaveAttachmentsLocally = True) Then
+                    Or (blnTruncate = True And blnShortenName = True) Then
 
                 '' Check if file already exists
                 '' if True, ask what to do to duplicated files:
@@ -977,7 +977,7 @@ Public Class OLReportItem
 
                 End If ' System.IO.File.Exists(strFileName)
 
-            End If ' blnTruncate = False Or saveOptions.blnTruncateAlways = True Or (blnTruncate = True And blnSaveAttachmentsLocally = True)
+            End If ' blnTruncate = False Or saveOptions.blnTruncateAlways = True Or (blnTruncate = True And blnShortenName = True)
 
             If blnCopyFile Then
 
@@ -1021,7 +1021,7 @@ Public Class OLReportItem
                                              Optional ByVal attFileName As String = "") As String
         Dim strFileName As String = ""
         Dim strRecipientName As String = Nothing
-        Dim blnTool As Boolean = False
+        Dim blnFieldAdded As Boolean = False
         Dim i As Integer
 
         ' Reports support no attachment field, so ffAtt adds nothing.
@@ -1048,7 +1048,7 @@ Public Class OLReportItem
 
                         ' Reports have no sent time here, so the creation time is used.
                         strFileName &= objMessage.CreationTime.ToString(fileNameFormat.dateFormat)
-                        blnTool = True
+                        blnFieldAdded = True
 
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffTo
 
@@ -1056,12 +1056,12 @@ Public Class OLReportItem
                         ' to them.
                         strRecipientName = objMessage.GetInspector.Session.CurrentUser.Name
                         strFileName &= strRecipientName
-                        blnTool = True
+                        blnFieldAdded = True
 
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffFrom
 
                         If Len(objMessage.Body) > 0 Then
-                            If objMessage.Body.ToString.Contains("To:") Then
+                            If objMessage.Body.Contains("To:") Then
                                 intStart = objMessage.Body.IndexOf("To:") + 3
                                 ' Takes the text between "To:" and "Subject:" in the body. If
                                 ' "Subject:" is missing or comes before "To:", the length is
@@ -1072,7 +1072,7 @@ Public Class OLReportItem
                                 strRecipientName = objMessage.Body.Substring(intStart, intLength).Trim
 
                                 strFileName &= strRecipientName
-                                blnTool = True
+                                blnFieldAdded = True
                             End If
 
                         End If
@@ -1080,19 +1080,19 @@ Public Class OLReportItem
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffSubject
 
                         If Len(objMessage.Subject) > 0 Then
-                            strFileName &= objMessage.Subject.ToString
-                            blnTool = True
+                            strFileName &= objMessage.Subject
+                            blnFieldAdded = True
                         End If
 
                     Case MsgGlobals.FilenameFormatFieldsEnum.ffUser
 
                         strFileName &= fileNameFormat.userText
-                        blnTool = True
+                        blnFieldAdded = True
 
                 End Select
 
-                If blnTool Then
-                    blnTool = False
+                If blnFieldAdded Then
+                    blnFieldAdded = False
                     strFileName &= fileNameFormat.delimiter
                 End If
 

@@ -27,7 +27,7 @@ Public Class dlgMain
         If SelPath = "Desktop" Then
             ' ExpTree reports the desktop by the name "Desktop". Mapping it to the real directory
             ' gives the save and new-folder handlers a file system path.
-            txtFullPath.Text = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory).ToString
+            txtFullPath.Text = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
         Else
             txtFullPath.Text = SelPath
         End If
@@ -595,8 +595,7 @@ Public Class dlgMain
         'Update program formatting settings
         dsProgramSettings.Tables(0).Rows(0).Item(0) = chkDeleteFromInbox.Checked.ToString()
 
-        Dim blnDeleteInbox As Boolean = chkDeleteFromInbox.Checked
-        pubSaveOptions.blnDeleteMessage = blnDeleteInbox
+        pubSaveOptions.blnDeleteMessage = chkDeleteFromInbox.Checked
         dsProgramSettings.Tables(0).Rows(0).Item(1) = cboDelimiter.Text
         dsProgramSettings.Tables(0).Rows(0).Item(2) = cboDateFormat.Text
         dsProgramSettings.Tables(0).Rows(0).Item(3) = txtDefaultUserText.Text
@@ -1024,10 +1023,10 @@ Public Class dlgMain
         ' These hidden labels carry the clicked folder to cmdSetSavePath and cmdClearSavePath.
         ' They are only updated on a mouse click, so they hold the last clicked node.
         lblSelectedFolderName.Text = e.Node.Text
-        lblSelectedFolderID.Text = strMailFolderID.ToString
+        lblSelectedFolderID.Text = strMailFolderID
 
         If Len(strPath) > 0 Then
-            lblConfiguredFolderSetup.Text = "Mail Folder:" & Chr(13) & Chr(10) & e.Node.Text & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Path:" & Chr(13) & Chr(10) & strPath.ToString
+            lblConfiguredFolderSetup.Text = "Mail Folder:" & Chr(13) & Chr(10) & e.Node.Text & Chr(13) & Chr(10) & Chr(13) & Chr(10) & "Path:" & Chr(13) & Chr(10) & strPath
         Else
             If e.Node.Text Is Nothing Then
                 lblConfiguredFolderSetup.Text = ""

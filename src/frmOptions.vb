@@ -342,7 +342,7 @@ Public Class frmOptions
             SafeTracer("")
             cb = CType(sender, ComboBox)
             ' Index 3 is "Attachments Only", and the save-as type is disabled for it.
-            If cb.SelectedIndex = 3 Then
+            If cb.SelectedIndex = MsgGlobals.SaveAttachmentsEnum.Attachments Then
                 cbSaveAsType.Enabled = False
             Else
                 cbSaveAsType.Enabled = True

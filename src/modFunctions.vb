@@ -67,7 +67,7 @@ Module modFunctions
         Dim Dlm As Boolean = False
         Dim i As Integer
         Dim Filename As String = ""
-        Dim strFile As String = Nothing
+        Dim firstRecipient As String = Nothing
 
         ' This maps the stored delimiter names the same way SetDelimeter does.
         If fileNameFormat.delimiter = "Space" Then
@@ -90,11 +90,11 @@ Module modFunctions
                             If objMessage.To.ToString.Contains(";") Then
                                 ' Only the first name in To is kept; text from the first ";"
                                 ' onward is dropped.
-                                strFile = objMessage.To.ToString.Substring(0, objMessage.To.ToString.IndexOf(";"))
+                                firstRecipient = objMessage.To.ToString.Substring(0, objMessage.To.ToString.IndexOf(";"))
                             Else
-                                strFile = objMessage.To.ToString
+                                firstRecipient = objMessage.To.ToString
                             End If
-                            Filename += strFile
+                            Filename += firstRecipient
                             Dlm = True
                         End If
                         ' This counts every entry in Recipients. It is appended even when To is
@@ -322,10 +322,10 @@ Module modFunctions
         readINI = ""
         Try
             SafeTracer()
-            Dim ini As String = ""
+            Dim defaultValue As String = ""
             ' The buffer holds 256 characters and the call is told 255. The return value is the
             ' number of characters copied, and any nonzero count counts as found.
-            ret = GetPrivateProfileString(section, key, ini, buffer, 255, "C:\Program Files\Microsoft Office\office\addins\WelsaLio\welsaLio4.ini")
+            ret = GetPrivateProfileString(section, key, defaultValue, buffer, 255, iniFile)
             DestinationPath = buffer.ToString
             If ret Then
                 ' Only the text before the first ";" is returned. A value with no ";" makes
