@@ -877,8 +877,8 @@ Public Class Connect
         Dim strErrorFolders As String = Nothing
         Dim UseDefaults As Boolean
         Dim UiFieldSize As Integer
-        Dim pubFileNameFormat As New FileNameFormat
-        Dim pubSaveOptions As SaveOptions
+        Dim folderFileNameFormat As New FileNameFormat
+        Dim folderSaveOptions As SaveOptions
         Dim outlookFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
         Dim outlookItems As Microsoft.Office.Interop.Outlook.Items
         Dim arrErrorLog As New Collections.ArrayList
@@ -921,44 +921,44 @@ Public Class Connect
                             outlookFolder = objNS.GetFolderFromID(FolderEntryID)
                             Dim strFolderName As String = outlookFolder.Name
 
-                            pubSaveOptions = New SaveOptions
+                            folderSaveOptions = New SaveOptions
 
                             ' Default options are copied field by field, so dialog choices
                             ' made while saving never change defaultSaveOptions.
                             If CType(currentConfiguredFolder("UseDefaultOptions"), Boolean) Or useDefaultAll Then
                                 UseDefaults = True
-                                pubSaveOptions.blnTruncateAlways = defaultSaveOptions.blnTruncateAlways
-                                pubSaveOptions.blnTruncateNever = defaultSaveOptions.blnTruncateNever
-                                pubSaveOptions.blnOverwriteAlways = defaultSaveOptions.blnOverwriteAlways
-                                pubSaveOptions.blnOverwriteNever = defaultSaveOptions.blnOverwriteNever
-                                pubSaveOptions.blnSaveAllCopy = defaultSaveOptions.blnSaveAllCopy
-                                pubSaveOptions.blnDeleteMessage = defaultSaveOptions.blnDeleteMessage
-                                pubSaveOptions.saveAsType = defaultSaveOptions.saveAsType
-                                pubSaveOptions.saveAttachments = defaultSaveOptions.saveAttachments
+                                folderSaveOptions.blnTruncateAlways = defaultSaveOptions.blnTruncateAlways
+                                folderSaveOptions.blnTruncateNever = defaultSaveOptions.blnTruncateNever
+                                folderSaveOptions.blnOverwriteAlways = defaultSaveOptions.blnOverwriteAlways
+                                folderSaveOptions.blnOverwriteNever = defaultSaveOptions.blnOverwriteNever
+                                folderSaveOptions.blnSaveAllCopy = defaultSaveOptions.blnSaveAllCopy
+                                folderSaveOptions.blnDeleteMessage = defaultSaveOptions.blnDeleteMessage
+                                folderSaveOptions.saveAsType = defaultSaveOptions.saveAsType
+                                folderSaveOptions.saveAttachments = defaultSaveOptions.saveAttachments
 
-                                pubFileNameFormat = MsgGlobals.pubFileNameFormat
+                                folderFileNameFormat = MsgGlobals.pubFileNameFormat
                             Else
                                 UseDefaults = False
-                                pubFileNameFormat = New FileNameFormat
+                                folderFileNameFormat = New FileNameFormat
                                 folderFFDelimiter = currentConfiguredFolder("FileFormatDelimiter").ToString
-                                pubFileNameFormat.delimiter = SetDelimeter(folderFFDelimiter)
-                                pubFileNameFormat.dateFormat = currentConfiguredFolder("FileFormatDateFormat").ToString
-                                pubFileNameFormat.userText = currentConfiguredFolder("FileFormatUserText").ToString
+                                folderFileNameFormat.delimiter = SetDelimeter(folderFFDelimiter)
+                                folderFileNameFormat.dateFormat = currentConfiguredFolder("FileFormatDateFormat").ToString
+                                folderFileNameFormat.userText = currentConfiguredFolder("FileFormatUserText").ToString
 
-                                pubSaveOptions.blnTruncateAlways = CType(currentConfiguredFolder("TruncateAlways"), Boolean)
-                                pubSaveOptions.blnTruncateNever = CType(currentConfiguredFolder("TruncateNever"), Boolean)
-                                pubSaveOptions.blnOverwriteAlways = CType(currentConfiguredFolder("OverwriteAlways"), Boolean)
-                                pubSaveOptions.blnOverwriteNever = CType(currentConfiguredFolder("OverwriteNever"), Boolean)
-                                pubSaveOptions.blnSaveAllCopy = CType(currentConfiguredFolder("SaveAllCopy"), Boolean)
-                                pubSaveOptions.blnDeleteMessage = CType(currentConfiguredFolder("DeleteMail"), Boolean)
-                                pubSaveOptions.saveAsType = CType(currentConfiguredFolder("SaveAsType"), Integer)
-                                pubSaveOptions.saveAttachments = GetSaveAttachments(CType(currentConfiguredFolder("SaveAttachments"), Integer))
+                                folderSaveOptions.blnTruncateAlways = CType(currentConfiguredFolder("TruncateAlways"), Boolean)
+                                folderSaveOptions.blnTruncateNever = CType(currentConfiguredFolder("TruncateNever"), Boolean)
+                                folderSaveOptions.blnOverwriteAlways = CType(currentConfiguredFolder("OverwriteAlways"), Boolean)
+                                folderSaveOptions.blnOverwriteNever = CType(currentConfiguredFolder("OverwriteNever"), Boolean)
+                                folderSaveOptions.blnSaveAllCopy = CType(currentConfiguredFolder("SaveAllCopy"), Boolean)
+                                folderSaveOptions.blnDeleteMessage = CType(currentConfiguredFolder("DeleteMail"), Boolean)
+                                folderSaveOptions.saveAsType = CType(currentConfiguredFolder("SaveAsType"), Integer)
+                                folderSaveOptions.saveAttachments = GetSaveAttachments(CType(currentConfiguredFolder("SaveAttachments"), Integer))
 
                                 ' Filename fields come from the child rows. Each Fields row
                                 ' has a Fields_Status row whose Name and Checked give one
                                 ' field, and checked fields are kept in row order.
                                 folderChild = currentConfiguredFolder.GetChildRows("ConfiguredFolder_Fields")
-                                pubFileNameFormat.fields = Nothing
+                                folderFileNameFormat.fields = Nothing
                                 UiFieldSize = 0
                                 Dim u As Integer
 
@@ -968,20 +968,20 @@ Public Class Connect
                                     Dim blnCurrentChecked As Boolean = CType(currentFolder(0)("Checked"), Boolean)
 
                                     If blnCurrentChecked Then
-                                        Array.Resize(pubFileNameFormat.fields, UiFieldSize + 1)
-                                        pubFileNameFormat.fields(UiFieldSize) = GetFileFormatEnum(FieldName)
+                                        Array.Resize(folderFileNameFormat.fields, UiFieldSize + 1)
+                                        folderFileNameFormat.fields(UiFieldSize) = GetFileFormatEnum(FieldName)
                                         UiFieldSize += 1
                                     End If
                                 Next
                                 ' With no checked field, the name falls back to the subject
                                 ' alone.
-                                If pubFileNameFormat.fields Is Nothing OrElse pubFileNameFormat.fields.Length = 0 Then
-                                    ReDim Preserve pubFileNameFormat.fields(0)
-                                    pubFileNameFormat.fields(0) = FilenameFormatFieldsEnum.ffSubject
+                                If folderFileNameFormat.fields Is Nothing OrElse folderFileNameFormat.fields.Length = 0 Then
+                                    ReDim Preserve folderFileNameFormat.fields(0)
+                                    folderFileNameFormat.fields(0) = FilenameFormatFieldsEnum.ffSubject
                                 End If
                             End If
 
-                            messageSaveResult = ProcessMessageFolder(outlookFolder, ConfiguredPath & "\", pubFileNameFormat, pubSaveOptions, messageStats)
+                            messageSaveResult = ProcessMessageFolder(outlookFolder, ConfiguredPath & "\", folderFileNameFormat, folderSaveOptions, messageStats)
                             If messageSaveResult = SaveMessageEnum.Cancel Then Exit For
                         Catch Ex As System.Exception
                             SafeTracerEx(Ex.Message)
@@ -1041,8 +1041,8 @@ Public Class Connect
         Dim strErrorFolders As String = Nothing
         Dim UseDefaults As Boolean
         Dim UiFieldSize As Integer
-        Dim pubFileNameFormat As New FileNameFormat
-        Dim pubSaveOptions As SaveOptions
+        Dim folderFileNameFormat As New FileNameFormat
+        Dim folderSaveOptions As SaveOptions
         Dim outlookFolder As Microsoft.Office.Interop.Outlook.MAPIFolder
         Dim outlookItems As Microsoft.Office.Interop.Outlook.Items
         UiFieldSize = 0
@@ -1086,38 +1086,38 @@ Public Class Connect
                     outlookFolder = objNS.GetFolderFromID(FolderEntryID)
                     outlookItems = outlookFolder.Items
 
-                    pubSaveOptions = New SaveOptions
+                    folderSaveOptions = New SaveOptions
 
                     If CType(currentConfiguredFolder("UseDefaultOptions"), Boolean) Or useDefaultAll Then
                         UseDefaults = True
-                        pubSaveOptions.blnTruncateAlways = defaultSaveOptions.blnTruncateAlways
-                        pubSaveOptions.blnTruncateNever = defaultSaveOptions.blnTruncateNever
-                        pubSaveOptions.blnOverwriteAlways = defaultSaveOptions.blnOverwriteAlways
-                        pubSaveOptions.blnOverwriteNever = defaultSaveOptions.blnOverwriteNever
-                        pubSaveOptions.blnSaveAllCopy = defaultSaveOptions.blnSaveAllCopy
-                        pubSaveOptions.blnDeleteMessage = defaultSaveOptions.blnDeleteMessage
-                        pubSaveOptions.saveAsType = defaultSaveOptions.saveAsType
-                        pubSaveOptions.saveAttachments = defaultSaveOptions.saveAttachments
+                        folderSaveOptions.blnTruncateAlways = defaultSaveOptions.blnTruncateAlways
+                        folderSaveOptions.blnTruncateNever = defaultSaveOptions.blnTruncateNever
+                        folderSaveOptions.blnOverwriteAlways = defaultSaveOptions.blnOverwriteAlways
+                        folderSaveOptions.blnOverwriteNever = defaultSaveOptions.blnOverwriteNever
+                        folderSaveOptions.blnSaveAllCopy = defaultSaveOptions.blnSaveAllCopy
+                        folderSaveOptions.blnDeleteMessage = defaultSaveOptions.blnDeleteMessage
+                        folderSaveOptions.saveAsType = defaultSaveOptions.saveAsType
+                        folderSaveOptions.saveAttachments = defaultSaveOptions.saveAttachments
 
-                        pubFileNameFormat = MsgGlobals.pubFileNameFormat
+                        folderFileNameFormat = MsgGlobals.pubFileNameFormat
                     Else
                         UseDefaults = False
                         folderFFDelimiter = currentConfiguredFolder("FileFormatDelimiter").ToString
-                        pubFileNameFormat.delimiter = SetDelimeter(folderFFDelimiter)
-                        pubFileNameFormat.dateFormat = currentConfiguredFolder("FileFormatDateFormat").ToString
-                        pubFileNameFormat.userText = currentConfiguredFolder("FileFormatUserText").ToString
+                        folderFileNameFormat.delimiter = SetDelimeter(folderFFDelimiter)
+                        folderFileNameFormat.dateFormat = currentConfiguredFolder("FileFormatDateFormat").ToString
+                        folderFileNameFormat.userText = currentConfiguredFolder("FileFormatUserText").ToString
 
-                        pubSaveOptions.blnTruncateAlways = CType(currentConfiguredFolder("TruncateAlways"), Boolean)
-                        pubSaveOptions.blnTruncateNever = CType(currentConfiguredFolder("TruncateNever"), Boolean)
-                        pubSaveOptions.blnOverwriteAlways = CType(currentConfiguredFolder("OverwriteAlways"), Boolean)
-                        pubSaveOptions.blnOverwriteNever = CType(currentConfiguredFolder("OverwriteNever"), Boolean)
-                        pubSaveOptions.blnSaveAllCopy = CType(currentConfiguredFolder("SaveAllCopy"), Boolean)
-                        pubSaveOptions.blnDeleteMessage = CType(currentConfiguredFolder("DeleteMail"), Boolean)
-                        pubSaveOptions.saveAsType = CType(currentConfiguredFolder("SaveAsType"), Integer)
-                        pubSaveOptions.saveAttachments = GetSaveAttachments(CType(currentConfiguredFolder("SaveAttachments"), Integer))
+                        folderSaveOptions.blnTruncateAlways = CType(currentConfiguredFolder("TruncateAlways"), Boolean)
+                        folderSaveOptions.blnTruncateNever = CType(currentConfiguredFolder("TruncateNever"), Boolean)
+                        folderSaveOptions.blnOverwriteAlways = CType(currentConfiguredFolder("OverwriteAlways"), Boolean)
+                        folderSaveOptions.blnOverwriteNever = CType(currentConfiguredFolder("OverwriteNever"), Boolean)
+                        folderSaveOptions.blnSaveAllCopy = CType(currentConfiguredFolder("SaveAllCopy"), Boolean)
+                        folderSaveOptions.blnDeleteMessage = CType(currentConfiguredFolder("DeleteMail"), Boolean)
+                        folderSaveOptions.saveAsType = CType(currentConfiguredFolder("SaveAsType"), Integer)
+                        folderSaveOptions.saveAttachments = GetSaveAttachments(CType(currentConfiguredFolder("SaveAttachments"), Integer))
 
                         folderChild = currentConfiguredFolder.GetChildRows("ConfiguredFolder_Fields")
-                        pubFileNameFormat.fields = Nothing
+                        folderFileNameFormat.fields = Nothing
                         UiFieldSize = 0
                         Dim u As Integer
 
@@ -1127,17 +1127,17 @@ Public Class Connect
                             Dim blnCurrentChecked As Boolean = CType(currentFolder(0)("Checked"), Boolean)
 
                             If blnCurrentChecked Then
-                                Array.Resize(pubFileNameFormat.fields, UiFieldSize + 1)
-                                pubFileNameFormat.fields(UiFieldSize) = GetFileFormatEnum(FieldName)
+                                Array.Resize(folderFileNameFormat.fields, UiFieldSize + 1)
+                                folderFileNameFormat.fields(UiFieldSize) = GetFileFormatEnum(FieldName)
                                 UiFieldSize += 1
                             End If
                         Next
-                        If pubFileNameFormat.fields Is Nothing OrElse pubFileNameFormat.fields.Length = 0 Then
-                            ReDim Preserve pubFileNameFormat.fields(0)
-                            pubFileNameFormat.fields(0) = FilenameFormatFieldsEnum.ffSubject
+                        If folderFileNameFormat.fields Is Nothing OrElse folderFileNameFormat.fields.Length = 0 Then
+                            ReDim Preserve folderFileNameFormat.fields(0)
+                            folderFileNameFormat.fields(0) = FilenameFormatFieldsEnum.ffSubject
                         End If
                     End If
-                    messageSaveResult = ProcessMessageFolder(outlookFolder, ConfiguredPath & "\", pubFileNameFormat, pubSaveOptions, messageStats)
+                    messageSaveResult = ProcessMessageFolder(outlookFolder, ConfiguredPath & "\", folderFileNameFormat, folderSaveOptions, messageStats)
                 Catch Ex As System.Exception
                     SafeTracerEx(Ex.Message)
                     SafeTracer("EntryId " & FolderEntryID)
@@ -1170,7 +1170,7 @@ Public Class Connect
     ByVal objDeletedFolder As Microsoft.Office.Interop.Outlook.MAPIFolder, ByRef saveOptions As SaveOptions, _
     ByRef messageStats As MessageStats) As SaveMessageEnum
 
-        Dim bTruncate, bOverwrite, bCopy, bOverwriteThisFile, bTruncateThisFile, bToggleMessage As Boolean
+        Dim bTruncate, bOverwrite, bCopy, bOverwriteThisFile, bTruncateThisFile, bSaveMessage As Boolean
         Dim continueResult As System.Windows.Forms.DialogResult
         Dim count_i, count_j As Integer
 
@@ -1185,7 +1185,7 @@ Public Class Connect
         count_j = 0
         bOverwriteThisFile = False
         bCopy = False
-        bToggleMessage = False
+        bSaveMessage = False
         SaveMessage = SaveMessageEnum.Fail
 
         Try
@@ -1203,7 +1203,7 @@ Public Class Connect
             Dim strLen As Integer = Len(strFileName) + 4
 
             'setting processing options, dialogs ask before filename length dialog if user cancels there.
-            'we set bToggleMessage = false for a cancel don't process message.
+            'we set bSaveMessage = false for a cancel don't process message.
             If strLen > 250 Then
                 'Check truncate option
                 If saveOptions.blnTruncateNever = False Then
@@ -1328,24 +1328,24 @@ Public Class Connect
                         Loop
 
                         strFileName = copyPath
-                        bToggleMessage = True
+                        bSaveMessage = True
 
                         messageStats.intFilesCopied += 1
                     End If
 
-                    ' bToggleMessage is the single go-ahead for the write below. It is set
+                    ' bSaveMessage is the single go-ahead for the write below. It is set
                     ' only for a new file, a copy, or an agreed overwrite.
                     If bOverwriteThisFile = True Or saveOptions.blnOverwriteAlways = True Then
-                        bToggleMessage = True
+                        bSaveMessage = True
                         messageStats.intFilesOverwritten += 1
                     End If
 
                 Else
-                    bToggleMessage = True
+                    bSaveMessage = True
                 End If
             End If
 
-            If bToggleMessage Then
+            If bSaveMessage Then
                 ' Together saves the message with its attachments; every other mode saves a
                 ' copy with the attachments removed.
                 If saveOptions.saveAttachments = SaveAttachmentsEnum.Together Then

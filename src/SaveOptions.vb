@@ -13,7 +13,7 @@ Public Class SaveOptions
     Public saveAsType As Integer
 
     Public Sub SetupSaveOptions(ByVal dsProgramSettings As DataSet, _
-                Optional ByVal blnAttachments As MsgGlobals.SaveAttachmentsEnum = MsgGlobals.SaveAttachmentsEnum.Together, _
+                Optional ByVal attachmentsOption As MsgGlobals.SaveAttachmentsEnum = MsgGlobals.SaveAttachmentsEnum.Together, _
                 Optional ByVal blnDelete As Boolean = False)
         ' All values come from row 0 of table 0. A missing column or unconvertible value stops the
         ' remaining reads, leaving those fields unchanged, and is only traced.
